@@ -19,7 +19,9 @@ namespace TORVAVIK.Common.Utility
         Middle,
 
         // 数値型です
-        Number
+        Number,
+
+        None = Normal, LikeForward = Front, String_After = Front, String_Both = Middle
     }
     #endregion
 
@@ -36,7 +38,9 @@ namespace TORVAVIK.Common.Utility
         Time,
 
         // 日付と時刻を対象範囲含まない最大で抽出します
-        EndTime = 3
+        EndTime = 3,
+
+        Ymd = Normal, DayEnd = EndTime
     }
 
     /// <summary>

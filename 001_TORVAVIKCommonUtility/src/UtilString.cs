@@ -117,7 +117,7 @@ namespace TORVAVIK.Common.Utility
         /// These integer codes match the SqlStringMember ordinals (1 Front, 2 Backward, 3 Middle, 4
         /// Number). Any other value, including 0, falls back to Normal.
         /// </summary>
-        public static string ToSql(string args, int sqlStringMember)
+        public static string ToSql(this string args, int sqlStringMember)
         {
             string retVal = "";
 
@@ -169,7 +169,7 @@ namespace TORVAVIK.Common.Utility
 
             return retVal;
         }
-        public static string ToSql(string args)
+        public static string ToSql(this string args)
         {
             return ToSql(args, SqlStringMember.Normal);
         }
