@@ -9,9 +9,9 @@ namespace TORVAVIK.OleDb
     {
         public static void CompactDatabase(string sourceConnection, string destConnection, string sourceFile, string destFile)
         {
-            // The ProgID resolves through the registry; if the Jet Replication component is not
-            // registered, t is null and the InvokeMember call below throws.
-            Type t = Type.GetTypeFromProgID("JRO.JetEngine");
+            // CreateObject finds the ProgID (a registered COM class, or under Mono a [ProgId] class
+            // in the app folder) and throws when there is none.
+            Type t = Microsoft.VisualBasic.Interaction.CreateObject("JRO.JetEngine").GetType();
             object j = null;
             try
             {
