@@ -1137,6 +1137,49 @@ Public Class frmREG161
 
     '''-------------------------------------------------------------------
     ''' <summary>
+    '''    行ヘッダーメニュー[削除][削除取消]のClickイベント
+    ''' </summary>
+    ''' <param name="sender">ToolMenuDeleteなら削除、ToolMenuUnDeleteなら削除取消</param>
+    ''' <param name="e"></param>
+    ''' <remarks>選択行(行の選択がなければ右クリックした行)の削除フラグを設定します。</remarks>
+    '''-------------------------------------------------------------------
+    Private Sub ToolMenuDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim strDelFlg As String = If(sender Is ToolMenuDelete, "1", "0")
+
+        Try
+            eshList.Redraw = False
+
+            Dim objRange As Range() = eshList.GetBlocks(BlocksType.Rows)
+            If objRange Is Nothing OrElse objRange.Length = 0 Then
+                objRange = New Range() {New Range(0, eshList.CellPosition.Row, eshList.MaxColumns - 1, eshList.CellPosition.Row)}
+            End If
+
+            For Each objData As Range In objRange
+                For intRowNo As Integer = objData.TopRow To objData.BottomRow
+                    eshList(LIST_COL_NO.DEL_FLG, intRowNo).Text = strDelFlg
+
+                    ' 削除取消は行の色を戻す
+                    If strDelFlg = "0" Then
+                        For intColNo As Integer = 0 To eshList.MaxColumns - 1
+                            eshList(intColNo, intRowNo).BackColor = Color.Empty
+                        Next
+                        eshList(LIST_COL_NO.STATUS_NM, intRowNo).BackColor = System.Drawing.ColorTranslator.FromWin32(UtilNumber.ToInt(eshList(LIST_COL_NO.STATUS_COLOR, intRowNo).Text))
+                    End If
+                Next
+            Next
+
+            G_fncSheetDelRowColor(eshList, LIST_COL_NO.DEL_FLG)
+            P_blnChangeFlg = True
+
+        Catch ex As Exception
+            G_fncMsgBox(Me.Text + "でエラーが発生しました。" + ControlChars.CrLf + "内容：" + ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
+        Finally
+            eshList.Redraw = True
+        End Try
+    End Sub
+
+    '''-------------------------------------------------------------------
+    ''' <summary>
     '''    クリックイベント
     ''' </summary>
     ''' <param name="sender"></param>

@@ -3,7 +3,7 @@ Imports TORVAVIK.Common.Utility
 Imports TORVAVIK.Win.Utility
 
 Partial Public Class frmSRC161
-    Inherits TORVAVIK.Win.frmBase
+    Inherits EvviRio.frmBase
 
 #Region "ボタンクリック(更新)イベント"
 

@@ -231,28 +231,28 @@ Partial Public Class frmSRC161
             eshSheet.SelectionType = CType(0, GrapeCity.Win.ElTabelle.SelectionType)
 
             'シートの書式設定
-            Call eshSheet.SetTextEditor(LIST_HISTORY.STK_PLACE_NM, 0, ImeMode.AlphaFull,
+            Call eshSheet.SetTextEditor(LIST_HISTORY.PLACE_CD_NM, 0, ImeMode.AlphaFull,
                                         False, True, True)
 
-            Call eshSheet.SetTextEditor(LIST_HISTORY.OUT_CAUSES, 0, ImeMode.AlphaFull,
+            Call eshSheet.SetTextEditor(LIST_HISTORY.OUT_PURP, 0, ImeMode.AlphaFull,
                                         False, True, True)
 
-            Call eshSheet.SetTextEditor(LIST_HISTORY.IO_MEMO, 0, ImeMode.AlphaFull,
+            Call eshSheet.SetTextEditor(LIST_HISTORY.EQ_IO_MEMO, 0, ImeMode.AlphaFull,
                                           False, True, True)
 
-            Call eshSheet.SetDateEditor(LIST_HISTORY.IO_DT, CType(0, GrapeCity.Win.ElTabelle.Editors.Visibility))
-            Call eshSheet.SetDateEditor(LIST_HISTORY.RETURN_DT, CType(0, GrapeCity.Win.ElTabelle.Editors.Visibility))
+            Call eshSheet.SetDateEditor(LIST_HISTORY.PLATE_IO_DT, CType(0, GrapeCity.Win.ElTabelle.Editors.Visibility))
+            Call eshSheet.SetDateEditor(LIST_HISTORY.RETURN_PLN_DT, CType(0, GrapeCity.Win.ElTabelle.Editors.Visibility))
             Call eshSheet.SetTimeDateEditor(LIST_HISTORY.UPDT_DT, CType(0, GrapeCity.Win.ElTabelle.Editors.Visibility))
 
             eshSheet.ColumnHeaders.Font = New Font("ＭＳ ゴシック", 9)
 
-            Call eshSheet.SetColumn(LIST_HISTORY.STATUS_NM, "管理状況", 54)
-            Call eshSheet.SetColumn(LIST_HISTORY.IO_DT, "入出庫日", 70)
-            Call eshSheet.SetColumn(LIST_HISTORY.STK_PLACE_NM, "所在場所", 90)
-            Call eshSheet.SetColumn(LIST_HISTORY.OUT_CAUSES, "出庫目的", 90)
-            Call eshSheet.SetColumn(LIST_HISTORY.RETURN_DT, "返却予定日", 70)
+            Call eshSheet.SetColumn(LIST_HISTORY.PLATE_IO_ID_NM, "管理状況", 54)
+            Call eshSheet.SetColumn(LIST_HISTORY.PLATE_IO_DT, "入出庫日", 70)
+            Call eshSheet.SetColumn(LIST_HISTORY.PLACE_CD_NM, "所在場所", 90)
+            Call eshSheet.SetColumn(LIST_HISTORY.OUT_PURP, "出庫目的", 90)
+            Call eshSheet.SetColumn(LIST_HISTORY.RETURN_PLN_DT, "返却予定日", 70)
             Call eshSheet.SetColumn(LIST_HISTORY.STAFF_NM, "担当者名", 70)
-            Call eshSheet.SetColumn(LIST_HISTORY.IO_MEMO, "入出庫備考", 64)
+            Call eshSheet.SetColumn(LIST_HISTORY.EQ_IO_MEMO, "入出庫備考", 64)
 
             '非表示でシート項目を設定
             Call eshSheet.SetColumn(LIST_HISTORY.UPDT_DT, LIST_HISTORY.UPDT_DT.ToString, 0, Nothing, Nothing, True)

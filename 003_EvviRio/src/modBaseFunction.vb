@@ -605,14 +605,14 @@ Partial Public Module modBaseFunction
 
                 ' With a formula, G_fncCalcFormula puts the unit count, not the raw quantity, in
                 ' place of "#" and the unit price in place of "@". bytTaxRound picks DecCeil for
-                ' NAIL, DecFloor for TRUNCATE and DecRound for anything else, each at intPos
+                ' CEIL, DecFloor for FLOOR and DecRound for anything else, each at intPos
                 ' digits.
                 If strPriceCalcStr <> "" Then
                     Select Case (bytTaxRound)
-                        Case modBaseConstant.TAX_ROUND.NAIL
+                        Case modBaseConstant.TAX_ROUND.CEIL
                             G_fncSumCalc = CType(TORVAVIK.Common.Utility.UtilNumber.DecCeil(G_fncCalcFormula _
                                                     (strPriceCalcStr, strA, strB, strC, strD, strE, strF, lngCnt.ToString, dblUnitPrice.ToString), intPos), Double)
-                        Case modBaseConstant.TAX_ROUND.TRUNCATE
+                        Case modBaseConstant.TAX_ROUND.FLOOR
                             G_fncSumCalc = CType(TORVAVIK.Common.Utility.UtilNumber.DecFloor(G_fncCalcFormula _
                                                     (strPriceCalcStr, strA, strB, strC, strD, strE, strF, lngCnt.ToString, dblUnitPrice.ToString), intPos), Double)
                         Case Else
@@ -623,9 +623,9 @@ Partial Public Module modBaseFunction
                     ' Without a formula the amount is unit count × unit price. Example: 3 units at
                     ' 1500.5 give 4501.5 before rounding.
                     Select Case (bytTaxRound)
-                        Case modBaseConstant.TAX_ROUND.NAIL
+                        Case modBaseConstant.TAX_ROUND.CEIL
                             G_fncSumCalc = CType(TORVAVIK.Common.Utility.UtilNumber.DecCeil(TORVAVIK.Common.Utility.UtilNumber.ToDouble(lngCnt) * dblUnitPrice, intPos), Double)
-                        Case modBaseConstant.TAX_ROUND.TRUNCATE
+                        Case modBaseConstant.TAX_ROUND.FLOOR
                             G_fncSumCalc = CType(TORVAVIK.Common.Utility.UtilNumber.DecFloor(TORVAVIK.Common.Utility.UtilNumber.ToDouble(lngCnt) * dblUnitPrice, intPos), Double)
                         Case Else
                             G_fncSumCalc = CType(TORVAVIK.Common.Utility.UtilNumber.DecRound(TORVAVIK.Common.Utility.UtilNumber.ToDouble(lngCnt) * dblUnitPrice, intPos), Double)
@@ -1488,8 +1488,8 @@ Partial Public Module modBaseFunction
 
             '出力したExcelファイルの表示を行う
             If System.IO.File.Exists(mstrSaveFilePath) Then
-                ' Process.Start opens the file with the program registered for its extension.
-                System.Diagnostics.Process.Start(mstrSaveFilePath)
+                ' The desktop's opener (xdg-open) opens the file with the program registered for its type.
+                System.Diagnostics.Process.Start("xdg-open", """" & mstrSaveFilePath & """")
             Else
                 Dim strMsg1 As String = "Excel出力に失敗しました。" & mstrSaveFilePath & "が存在しません。"
                 Dim intMode1 As Integer = vbExclamation
