@@ -221,10 +221,11 @@ namespace GrapeCity.Win.ElTabelle.Editors
             return item == null ? null : item.Value;
         }
 
+        /// <summary>A value that matches no item is not kept.</summary>
         internal override object Normalize(object value)
         {
             ComboItem item = FindByValue(value);
-            return item == null ? value : item.Value;
+            return item == null ? null : item.Value;
         }
 
         internal override bool Typed

@@ -252,7 +252,7 @@ namespace GrapeCity.Win.ElTabelle
     {
         internal readonly Sheet sheet;
         internal readonly HeaderCell header;
-        internal GridEditor Editor;
+        private GridEditor editor;
         internal bool Locked;
         internal BorderLine border;
         private Color backColor = Color.Empty;
@@ -270,6 +270,13 @@ namespace GrapeCity.Win.ElTabelle
         {
             get { return backColor; }
             set { backColor = value; sheet.ColumnChanged(this); }
+        }
+
+        /// <summary>Editor of the column's cells that have none of their own (Nothing: plain text).</summary>
+        public GridEditor Editor
+        {
+            get { return editor; }
+            set { editor = value; sheet.ColumnChanged(this); }
         }
 
         public Color DisabledBackColor

@@ -652,12 +652,6 @@ namespace GrapeCity.Win.ElTabelle
             }
         }
 
-        internal void SetColumnEditor(int column, GridEditor editor)
-        {
-            columns[column].Editor = editor;
-            grid.Invalidate();
-        }
-
         internal void SetColumnLocked(int column, bool locked)
         {
             columns[column].Locked = locked;

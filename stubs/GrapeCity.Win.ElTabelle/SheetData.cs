@@ -83,7 +83,7 @@ namespace GrapeCity.Win.ElTabelle
                 }
                 if (c < editors.Length && editors[c].Trim().Length > 0)
                 {
-                    sheet.SetColumnEditor(c, NewEditor(editors[c].Trim()));
+                    sheet.Columns[c].Editor = NewEditor(editors[c].Trim());
                 }
                 if (c < locked.Length)
                 {
