@@ -80,6 +80,7 @@ namespace GrapeCity.Win.Input
 
         public HighlightText HighlightText { get; set; }
 
+        // Kept only: the text is drawn left-aligned.
         public AlignHorizontal TextHAlign { get; set; }
 
         public AlignVertical TextVAlign { get; set; }
