@@ -126,7 +126,6 @@ Partial Class frmREG160
         '
         'txtSearch
         '
-        Me.txtSearch.ImeMode = System.Windows.Forms.ImeMode.Disable
         Me.txtSearch.MaxLength = 10
         Me.txtSearch.Name = "txtSearch"
         Me.txtSearch.Size = New System.Drawing.Size(120, 25)

@@ -507,8 +507,8 @@ Partial Public Class frmSRC161
                     lblEqClassNm.Text = drData("EQ_CLASS_NM").ToString
                     lblEquipmentIdNm.Text = drData("EQUIPMENT_ID_NM").ToString
                     ' A null date leaves the control as the clear step set it.
-                    If IsDBNull(drData("STK_START_DT")) = False Then idaStkStartDt.Value = ToDate(drData("STK_START_DT"))
-                    If IsDBNull(drData("STK_END_DT")) = False Then idaStkEndDt.Value = ToDate(drData("STK_END_DT"))
+                    If IsDBNull(drData("STK_START_DT")) = False Then idaStkStartDt.Value = UtilDate.ToDate(drData("STK_START_DT"))
+                    If IsDBNull(drData("STK_END_DT")) = False Then idaStkEndDt.Value = UtilDate.ToDate(drData("STK_END_DT"))
                     iedMemo.Text = drData("DETAIL_MEMO").ToString
                     lblStatusNm.Text = drData("STATUS_NM").ToString
                     ' FromWin32 reads the stored integer as 0x00BBGGRR. For example, 255 gives red
