@@ -823,6 +823,18 @@ namespace GrapeCity.Win.ElTabelle
             }
         }
 
+        private void SelectActiveOnly()
+        {
+            PlaceGridCurrent();
+            if (grid.CurrentCell != null && viewMode == ViewMode.Normal)
+            {
+                quiet++;
+                grid.ClearSelection();
+                grid.CurrentCell.Selected = true;
+                quiet--;
+            }
+        }
+
         /// <summary>Moves the active cell with LeaveCell (cancellable) and EnteredCell.</summary>
         internal bool MoveActive(int column, int row)
         {
@@ -839,6 +851,11 @@ namespace GrapeCity.Win.ElTabelle
             if (e.Cancel)
             {
                 PlaceGridCurrent();
+                if (grid.IsHandleCreated)
+                {
+                    // a mouse click selects the clicked cell after this; select the active one again
+                    grid.BeginInvoke((MethodInvoker)SelectActiveOnly);
+                }
                 return false;
             }
             activeColumn = column;
