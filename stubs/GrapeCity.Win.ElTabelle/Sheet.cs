@@ -560,6 +560,11 @@ namespace GrapeCity.Win.ElTabelle
         /// <summary>Orders the rows by the keys, first key first. Rows whose key cell is empty go last; the active cell keeps its place.</summary>
         public void Sort(SortItem[] keys)
         {
+            Dictionary<Row, int> place = new Dictionary<Row, int>();
+            for (int i = 0; i < rows.Count; i++)
+            {
+                place[rows[i]] = i;
+            }
             List<Row> sorted = rows.ToList();
             sorted.Sort((a, b) =>
             {
@@ -571,7 +576,7 @@ namespace GrapeCity.Win.ElTabelle
                         return c;
                     }
                 }
-                return rows.IndexOf(a).CompareTo(rows.IndexOf(b));
+                return place[a].CompareTo(place[b]);
             });
             rows.Clear();
             rows.AddRange(sorted);
