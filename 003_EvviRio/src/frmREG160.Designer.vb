@@ -30,13 +30,13 @@ Partial Class frmREG160
         Me.mnuMST074 = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuSystem = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuSYS902 = New System.Windows.Forms.ToolStripMenuItem
-        Me.tspSearch = New System.Windows.Forms.ToolStrip
-        Me.lblSearch = New System.Windows.Forms.ToolStripLabel
-        Me.txtSearch = New System.Windows.Forms.ToolStripTextBox
+        Me.pnlSearch = New System.Windows.Forms.Panel
+        Me.lblSearch = New System.Windows.Forms.Label
+        Me.txtSearch = New System.Windows.Forms.TextBox
         Me.stsMain = New System.Windows.Forms.StatusStrip
         Me.ToolStripStatusLabel = New System.Windows.Forms.ToolStripStatusLabel
         Me.mnuMain.SuspendLayout()
-        Me.tspSearch.SuspendLayout()
+        Me.pnlSearch.SuspendLayout()
         Me.stsMain.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -111,24 +111,33 @@ Partial Class frmREG160
         Me.mnuSYS902.Name = "mnuSYS902"
         Me.mnuSYS902.Text = "ISJexインターフェース"
         '
-        'tspSearch
+        'pnlSearch
         '
-        Me.tspSearch.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.lblSearch, Me.txtSearch})
-        Me.tspSearch.Location = New System.Drawing.Point(0, 24)
-        Me.tspSearch.Name = "tspSearch"
-        Me.tspSearch.Size = New System.Drawing.Size(1008, 25)
-        Me.tspSearch.TabIndex = 1
+        Me.pnlSearch.Controls.Add(Me.lblSearch)
+        Me.pnlSearch.Controls.Add(Me.txtSearch)
+        Me.pnlSearch.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlSearch.Location = New System.Drawing.Point(0, 24)
+        Me.pnlSearch.Name = "pnlSearch"
+        Me.pnlSearch.Size = New System.Drawing.Size(1008, 28)
+        Me.pnlSearch.TabIndex = 1
         '
         'lblSearch
         '
+        Me.lblSearch.Location = New System.Drawing.Point(8, 4)
         Me.lblSearch.Name = "lblSearch"
+        Me.lblSearch.Size = New System.Drawing.Size(84, 20)
+        Me.lblSearch.TabIndex = 0
         Me.lblSearch.Text = "備品管理番号"
+        Me.lblSearch.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'txtSearch
         '
+        Me.txtSearch.ImeMode = System.Windows.Forms.ImeMode.Disable
+        Me.txtSearch.Location = New System.Drawing.Point(92, 4)
         Me.txtSearch.MaxLength = 10
         Me.txtSearch.Name = "txtSearch"
-        Me.txtSearch.Size = New System.Drawing.Size(120, 25)
+        Me.txtSearch.Size = New System.Drawing.Size(120, 19)
+        Me.txtSearch.TabIndex = 1
         '
         'stsMain
         '
@@ -150,7 +159,7 @@ Partial Class frmREG160
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1008, 729)
         Me.Controls.Add(Me.stsMain)
-        Me.Controls.Add(Me.tspSearch)
+        Me.Controls.Add(Me.pnlSearch)
         Me.Controls.Add(Me.mnuMain)
         Me.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.IsMdiContainer = True
@@ -158,10 +167,11 @@ Partial Class frmREG160
         Me.Name = "frmREG160"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "EvviRio"
+        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         Me.mnuMain.ResumeLayout(False)
         Me.mnuMain.PerformLayout()
-        Me.tspSearch.ResumeLayout(False)
-        Me.tspSearch.PerformLayout()
+        Me.pnlSearch.ResumeLayout(False)
+        Me.pnlSearch.PerformLayout()
         Me.stsMain.ResumeLayout(False)
         Me.stsMain.PerformLayout()
         Me.ResumeLayout(False)
@@ -181,9 +191,9 @@ Partial Class frmREG160
     Friend WithEvents mnuMST074 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuSystem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuSYS902 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents tspSearch As System.Windows.Forms.ToolStrip
-    Friend WithEvents lblSearch As System.Windows.Forms.ToolStripLabel
-    Friend WithEvents txtSearch As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents pnlSearch As System.Windows.Forms.Panel
+    Friend WithEvents lblSearch As System.Windows.Forms.Label
+    Friend WithEvents txtSearch As System.Windows.Forms.TextBox
     Friend WithEvents stsMain As System.Windows.Forms.StatusStrip
     Friend WithEvents ToolStripStatusLabel As System.Windows.Forms.ToolStripStatusLabel
 End Class
