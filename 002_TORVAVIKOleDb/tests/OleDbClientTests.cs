@@ -139,6 +139,25 @@ namespace TORVAVIK.OleDb.Tests
         }
 
         [Fact]
+        public void ClientOpensWithThePasswordArgumentReopensAndFailsOnAMissingFile()
+        {
+            Assert.True(db.IsConnect);
+            Assert.Equal(path, db.DataSource);
+            Assert.True(db.BeginTransaction());
+            Assert.False(db.BeginTransaction());
+            Assert.True(db.Commit());
+            Assert.False(db.Commit());
+            Assert.Equal(4, db.ExecuteCount("SELECT * FROM SAT004 WHERE KIND_CD = 'EQ_STATUS'"));
+            db.Close();
+            Assert.False(db.IsConnect);
+            db.Open(path, "");
+            Assert.Equal("999", db.ExecuteScalar("SELECT USER_CD FROM BMT001"));
+
+            Assert.ThrowsAny<Exception>(() => new OleDbClient(path + ".missing", "pw"));
+            Assert.False(File.Exists(path + ".missing"));
+        }
+
+        [Fact]
         public void CompactDatabaseLeavesAWorkingFileNoLarger()
         {
             db.ExecuteNonQuery("INSERT INTO BDT161 (EQ_STK_NO, MEMO) VALUES ('0000001', '" + new string('x', 200000) + "')");

@@ -42,4 +42,30 @@ Public Class MainWindowTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ClearControlEmptiesInputsDisplayLabelsAndSheetRowsButKeepsCaptions()
+        Using objDb As New TestDb(), objAnswer As New DialogAnswerer()
+            objDb.Scalar("INSERT INTO BDT161 (EQ_STK_NO, STATUS) VALUES ('2600001', 0)")
+            objDb.Scalar("INSERT INTO BDT162 (EQ_STK_NO, EQ_DETAIL_NO, EQUIPMENT_NM, MODEL_NO, EQUIPMENT_ID) VALUES ('2600001', 1, '机', 'X-1', 1)")
+            Dim frmSearch As frmSRC161 = objDb.Open(Of frmSRC161)(objDb.MainForm.mnuSRC161)
+            ' The form's Load clears the designer's sample texts from the display labels only.
+            Assert.Equal("", frmSearch.lblStatusNm.Text)
+            Assert.Equal("備品区分", frmSearch.LabelEx3.Text)
+
+            frmSearch.btnTabSerch.PerformClick()
+            frmSearch.iedSrcEqStkNo.Text = "26"
+            frmSearch.iedSrcModelNo.Text = "X-1"
+            frmSearch.icoSrcEquipmentId.SelectedIndex = 1
+            frmSearch.btnSrcDisp.PerformClick()
+            Assert.Equal(1, frmSearch.eshSrcList.MaxRows)
+
+            Assert.True(G_fncClearControl(frmSearch.grpTabSerch))
+            Assert.Equal("", frmSearch.iedSrcEqStkNo.Text)
+            Assert.Equal("", frmSearch.iedSrcModelNo.Text)
+            Assert.Equal("", frmSearch.icoSrcEquipmentId.Text)
+            Assert.Equal(0, frmSearch.eshSrcList.MaxRows)
+            Assert.Equal("備品管理番号", frmSearch.lblSrcEqStkNo.Text)
+        End Using
+    End Sub
+
 End Class
