@@ -67,9 +67,9 @@ namespace TORVAVIK.Win.Utility
         {
             if (save)
             {
-                sheet.Header.Center = CenterHeader ?? "";
-                sheet.Header.Right = RightHeader ?? "";
-                sheet.Footer.Center = CenterFooter ?? "";
+                sheet.Header.Center = HeaderText(CenterHeader);
+                sheet.Header.Right = HeaderText(RightHeader);
+                sheet.Footer.Center = HeaderText(CenterFooter);
                 if (!string.IsNullOrEmpty(PrintTitleRows))
                 {
                     sheet.RepeatingRows = CellRangeAddress.ValueOf(PrintTitleRows.Replace("$", ""));
@@ -81,6 +81,12 @@ namespace TORVAVIK.Win.Utility
             }
             book = null;
             sheet = null;
+        }
+
+        /// <summary>Excel takes vbCr as a new line in a header; the file keeps a new line as LF.</summary>
+        private static string HeaderText(string text)
+        {
+            return (text ?? "").Replace("\r\n", "\n").Replace('\r', '\n');
         }
 
         private string SavePath()
