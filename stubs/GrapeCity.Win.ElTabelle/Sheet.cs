@@ -756,7 +756,11 @@ namespace GrapeCity.Win.ElTabelle
                     g.Visible = !c.Hidden;
                     g.AutoSizeMode = autoExtendLastColumn && i == last ? DataGridViewAutoSizeColumnMode.Fill : DataGridViewAutoSizeColumnMode.None;
                     g.MinimumWidth = 2;
-                    g.Width = Math.Max(2, c.Width);
+                    if (g.AutoSizeMode != DataGridViewAutoSizeColumnMode.Fill)
+                    {
+                        // a filling column keeps the width the grid gave it
+                        g.Width = Math.Max(2, c.Width);
+                    }
                 }
             }
             finally
