@@ -59,6 +59,16 @@ Friend Class TestDb
         Application.DoEvents()
     End Sub
 
+    ''' <summary>A user's typing into a sheet cell: the cell is made active, edited in the grid and committed.</summary>
+    Friend Shared Sub TypeCell(ByVal eshSheet As GrapeCity.Win.ElTabelle.Sheet, ByVal intCol As Integer, ByVal intRow As Integer, ByVal strText As String)
+        eshSheet.ActivePosition = New GrapeCity.Win.ElTabelle.Position(intCol, intRow)
+        Dim grdCells As DataGridView = eshSheet.Controls.OfType(Of DataGridView)().First()
+        grdCells.BeginEdit(True)
+        grdCells.EditingControl.Text = strText
+        grdCells.EndEdit()
+        Application.DoEvents()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each frmChild As Form In MainForm.MdiChildren
             frmChild.Dispose()
@@ -83,6 +93,8 @@ Friend Class DialogAnswerer
     Friend ReadOnly Answers As New Queue(Of DialogResult)
     ''' <summary>The file name given to the next file dialogs.</summary>
     Friend FileName As String = ""
+    ''' <summary>What to do in the next modal forms of the program (each action gets one form when it shows).</summary>
+    Friend ReadOnly Forms As New Queue(Of Action(Of Form))
 
     Private WithEvents P_tmrWatch As New Timer With {.Interval = 50}
     Private ReadOnly P_lstDone As New List(Of Form)
@@ -101,7 +113,8 @@ Friend Class DialogAnswerer
                 Messages.Add(CStr(typForm.GetField("msgbox_text", FLAGS).GetValue(frmOpen)))
                 Dim btnList As Button() = CType(typForm.GetField("buttons", FLAGS).GetValue(frmOpen), Button()).Where(Function(b) b IsNot Nothing).ToArray()
                 Dim dlgWanted As DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.Yes)
-                Dim btnPress As Button = If(btnList.FirstOrDefault(Function(b) b.DialogResult = dlgWanted), _
+                ' Mono's message box buttons have no DialogResult of their own: they are told apart by their text.
+                Dim btnPress As Button = If(btnList.FirstOrDefault(Function(b) b.DialogResult = dlgWanted OrElse b.Text = dlgWanted.ToString()), _
                                             If(btnList.FirstOrDefault(Function(b) b.DialogResult = DialogResult.OK), btnList(0)))
                 btnPress.PerformClick()
             ElseIf typForm.FullName = "System.Windows.Forms.CommonDialog+DialogForm" Then
@@ -110,6 +123,9 @@ Friend Class DialogAnswerer
                 Dim typDialog As Type = GetType(FileDialog)
                 CType(typDialog.GetField("fileNameComboBox", FLAGS).GetValue(dlgFile), ComboBox).Text = FileName
                 CType(typDialog.GetField("openSaveButton", FLAGS).GetValue(dlgFile), Button).PerformClick()
+            ElseIf frmOpen.Modal AndAlso Forms.Count > 0 Then
+                P_lstDone.Add(frmOpen)
+                Forms.Dequeue()(frmOpen)
             End If
         Next
     End Sub
