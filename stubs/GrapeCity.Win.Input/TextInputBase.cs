@@ -126,6 +126,37 @@ namespace GrapeCity.Win.Input
             if (!AcceptsChar(e.KeyChar) || !AcceptsText(candidate)) e.Handled = true;
         }
 
+        /// <summary>
+        /// Enter moves to the next control and Shift+Enter back (a barcode scanner ends with Enter); a
+        /// multi-line box keeps Enter. As on Windows, this control is validated once the focus has
+        /// moved, so a Validating handler may send the focus anywhere, back here too (Mono would
+        /// validate first and then move on regardless).
+        /// </summary>
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if (e.Handled || Multiline || e.KeyCode != Keys.Enter || e.Control || e.Alt) return;
+            e.Handled = true;
+            e.SuppressKeyPress = true;
+            Control container = FindForm() ?? Parent;
+            if (container == null) return;
+            bool validates = CausesValidation;
+            CausesValidation = false;
+            try
+            {
+                container.SelectNextControl(this, !e.Shift, true, true, true);
+            }
+            finally
+            {
+                CausesValidation = validates;
+            }
+            if (!validates || Focused) return;
+            CancelEventArgs check = new CancelEventArgs();
+            OnValidating(check);
+            if (check.Cancel) Focus();
+            else OnValidated(EventArgs.Empty);
+        }
+
         protected override void OnTextChanged(EventArgs e)
         {
             // A paste past the limit is cut back to what fits.
