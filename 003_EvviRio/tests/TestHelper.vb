@@ -125,7 +125,8 @@ Friend Class DialogAnswerer
                 CType(typDialog.GetField("openSaveButton", FLAGS).GetValue(dlgFile), Button).PerformClick()
             ElseIf frmOpen.Modal AndAlso Forms.Count > 0 Then
                 P_lstDone.Add(frmOpen)
-                Forms.Dequeue()(frmOpen)
+                ' Run after this tick, so that message boxes the action opens are answered by the next ticks.
+                frmOpen.BeginInvoke(Forms.Dequeue(), frmOpen)
             End If
         Next
     End Sub
