@@ -133,4 +133,86 @@ Public Class SRC161Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RegisterChecksStaffPlaceAndDatesAndUnsavedInputIsAskedFor()
+        Using objDb As New TestDb(True), objAnswer As New DialogAnswerer()
+            REG162Tests.AddItems(objDb)
+            objDb.Scalar("INSERT INTO BMT001 (USER_CD, USER_NM, DEL_FLG) VALUES ('001', '山田', 0)")
+            objDb.Scalar("INSERT INTO BDT163 (EQ_STK_NO, IO_DETAIL_NO, PLATE_IO_ID, PLATE_IO_DT, PLACE_CD) VALUES ('2600001', 1, 0, '2099-01-01 00:00:00', '001')")
+            Dim frm As frmSRC161 = objDb.Open(Of frmSRC161)(objDb.MainForm.mnuSRC161)
+            frm.btnReg.PerformClick()
+            ' In Normal the staff is typed (a code, then Enter) or picked from the user list.
+            frm.idaIoStaffCd.Focus()
+            frm.idaIoStaffCd.Text = "555"
+            TestDb.PressKey(frm.idaIoStaffCd, Keys.Enter)
+            Assert.Equal("", frm.idaIoStaffCd.Text)
+            objAnswer.Forms.Enqueue(Sub(frmOpen As Form)
+                                        Dim frmUser As frmLST000 = CType(frmOpen, frmLST000)
+                                        frmUser.lvwList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "001").Selected = True
+                                        frmUser.btnOk.PerformClick()
+                                    End Sub)
+            frm.btnIoStaffCd.PerformClick()
+            Assert.Equal({"001", "山田"}, {frm.idaIoStaffCd.Text, frm.lblIoStaffNm.Text})
+            ' No place: the message, then the place list opens.
+            PickInList(objAnswer, "会議室")
+            frm.btnReg.PerformClick()
+            Assert.Equal("会議室", frm.lblPlaceNm.Text)
+            objDb.Scalar("UPDATE BMT072 SET DEL_FLG = 1 WHERE PLACE_CD = '101'")
+            frm.btnReg.PerformClick()
+            objDb.Scalar("UPDATE BMT072 SET DEL_FLG = 0 WHERE PLACE_CD = '101'")
+            frm.idaReturnPlnDt.Value = Today.AddDays(-1)
+            frm.btnReg.PerformClick()
+            frm.idaReturnPlnDt.Value = Nothing
+            frm.btnReg.PerformClick()
+            Assert.Equal({"担当者を入力してください。", "入力された担当者は該当データが存在しません。", "使用場所を入力してください。", _
+                          "使用場所が誤っています。", "返却予定日の日付が正しくありません。", "出庫日の日付が正しくありません。"}, objAnswer.Messages)
+            Assert.Equal(1L, objDb.Scalar("SELECT COUNT(*) FROM BDT163"))
+
+            ' Leaving the item with its input asks first; No keeps it.
+            objAnswer.Answers.Enqueue(DialogResult.No)
+            frm.treList.SelectedNode = frm.treList.Nodes(0).Nodes(1)
+            Assert.Equal("001", frm.idaIoStaffCd.Text)
+            frm.idaPlateIoDt.Value = #1/2/2099#
+            frm.btnReg.PerformClick()
+            Assert.Equal("2|001|山田|101", objDb.Scalar("SELECT IO_DETAIL_NO || '|' || STAFF_CD || '|' || STAFF_NM || '|' || PLACE_CD FROM BDT163 WHERE PLATE_IO_DT > '2099-01-01 12:00:00'"))
+            frm.idaEqIoMemo.Text = "修理"
+            objAnswer.Answers.Enqueue(DialogResult.No)
+            frm.btnBack.PerformClick()
+            Assert.False(frm.IsDisposed)
+            frm.btnBack.PerformClick()
+            Assert.True(frm.IsDisposed)
+            Assert.Equal(Enumerable.Repeat("保存されていません。よろしいですか？", 3), objAnswer.Messages.Where(Function(s) s.StartsWith("保存")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InfoOutputIsForNormalOnlyAndWritesTheItemItsHistoryAndPhoto()
+        Using objDb As New TestDb()
+            REG162Tests.AddItems(objDb)
+            Assert.False(objDb.Open(Of frmSRC161)(objDb.MainForm.mnuSRC161).btnExcelOutput.Enabled)
+        End Using
+        Using objDb As New TestDb(True), objAnswer As New DialogAnswerer()
+            REG162Tests.AddItems(objDb)
+            Dim strPhoto As String = Path.Combine(objDb.Folder, "desk.png")
+            Using bmpPhoto As New Bitmap(8, 8)
+                bmpPhoto.Save(strPhoto, Imaging.ImageFormat.Png)
+            End Using
+            objDb.Scalar("UPDATE BDT161 SET MEMO = '" & strPhoto & "', STK_START_DT = '2026-04-01 00:00:00' WHERE EQ_STK_NO = '2600001'")
+            objDb.Scalar("INSERT INTO BDT163 (EQ_STK_NO, IO_DETAIL_NO, PLATE_IO_ID, PLATE_IO_DT, PLACE_CD, OUT_PURP) VALUES ('2600001', 1, 1, '2026-04-02 00:00:00', '101', '貸出'), ('2600001', 2, 0, '2026-04-03 00:00:00', '001', NULL)")
+            Dim frm As frmSRC161 = objDb.Open(Of frmSRC161)(objDb.MainForm.mnuSRC161)
+            Assert.NotNull(frm.picImage.Image)
+            objAnswer.FileName = Path.Combine(objDb.Folder, "info.xls")
+            frm.btnExcelOutput.PerformClick()
+            Using stmXls As New FileStream(objAnswer.FileName, FileMode.Open, FileAccess.Read)
+                Dim objBook As New HSSFWorkbook(stmXls)
+                Dim objSheet = objBook.GetSheetAt(0)
+                Dim strCells As String() = {"C2", "C3", "C4", "C6", "C7", "K2", "K4", "A11", "A12", "C12", "E12", "A13", "E13", "K13"}
+                Assert.Equal({"2600001", "片袖机", "D-100", "事務用品 机", "倉庫", "2026/04/01", "備品", "管理状況", "入庫", "2026/04/03", "倉庫", "出庫", "会議室", "貸出"}, _
+                             strCells.Select(Function(a) objSheet.GetRow(New NPOI.SS.Util.CellReference(a).Row).GetCell(New NPOI.SS.Util.CellReference(a).Col).StringCellValue))
+                Assert.Equal(1, objBook.GetAllPictures().Count)
+            End Using
+            Assert.Empty(objAnswer.Messages)
+        End Using
+    End Sub
+
 End Class
