@@ -84,6 +84,10 @@ Public Class SRC161Tests
                 mthHeader.Invoke(grdList, New Object() {New DataGridViewCellMouseEventArgs(3, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
                 Assert.Equal(strOrder, Column(frm.eshList, 0).Concat({frm.eshList.ColumnHeaders(3).Value.ToString().Trim()}))
             Next
+            ' 再表示 reloads the node's list in number order and keeps the chosen item.
+            frm.eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(1, 0)
+            frm.btnDisplay.PerformClick()
+            Assert.Equal({"2600001", "2600002", "型番", "2600002"}, Column(frm.eshList, 0).Concat({frm.eshList.ColumnHeaders(3).Value.ToString(), frm.eshList(0, frm.eshList.ActivePosition.Row).Text}))
             Assert.Empty(objAnswer.Messages)
         End Using
     End Sub
