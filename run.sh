@@ -16,6 +16,8 @@ XVFB=(xvfb-run -a -s "-noreset -screen 0 1280x1024x24")
 
 case "$1" in
   test)
+    # Excel output hands the saved file to xdg-open; in tests no opener is wanted.
+    export BROWSER=true
     "${XVFB[@]}" dotnet test EvviRio.sln 2>&1 | tee test.out; rc=$?
     awk '/Failed:.*Passed:/{gsub(/,/,""); for(i=1;i<=NF;i++){if($i=="Failed:")f+=$(i+1); if($i=="Passed:")p+=$(i+1)}} END{printf "%d passed, %d failed\n",p,f; exit (p==0)}' test.out || rc=1
     exit $rc ;;
