@@ -934,7 +934,7 @@ namespace GrapeCity.Win.ElTabelle
         private void ApplyViewMode()
         {
             bool rowView = viewMode != ViewMode.Normal;
-            grid.SelectionMode = rowView ? DataGridViewSelectionMode.FullRowSelect : DataGridViewSelectionMode.CellSelect;
+            grid.SelectionMode = rowView ? DataGridViewSelectionMode.FullRowSelect : DataGridViewSelectionMode.RowHeaderSelect;
             grid.MultiSelect = selectionType != SelectionType.Single;
             grid.Invalidate();
         }

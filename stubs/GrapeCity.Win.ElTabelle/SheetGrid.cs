@@ -158,6 +158,12 @@ namespace GrapeCity.Win.ElTabelle
         protected override void OnCellBeginEdit(DataGridViewCellCancelEventArgs e)
         {
             base.OnCellBeginEdit(e);
+            // A key held with Ctrl or Alt is a shortcut (the form's Ctrl+F), not typing.
+            if ((ModifierKeys & (Keys.Control | Keys.Alt)) != 0)
+            {
+                e.Cancel = true;
+                return;
+            }
             Cell cell = CellAt(e.ColumnIndex, e.RowIndex);
             if (cell == null || !sheet.Editable(cell) || !cell.Editor.Typed)
             {
