@@ -758,8 +758,9 @@ namespace GrapeCity.Win.ElTabelle
                     g.MinimumWidth = 2;
                     if (g.AutoSizeMode != DataGridViewAutoSizeColumnMode.Fill)
                     {
-                        // a filling column keeps the width the grid gave it
-                        g.Width = Math.Max(2, c.Width);
+                        // a filling column keeps the width the grid gave it; a hidden one takes none, as
+                        // Mono's horizontal scrolling counts hidden widths and could not reach the last columns
+                        g.Width = c.Hidden ? 2 : Math.Max(2, c.Width);
                     }
                 }
             }
