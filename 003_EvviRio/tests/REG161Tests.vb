@@ -11,21 +11,19 @@ Public Class REG161Tests
                   MEMO = 16, DISP_DT = 17, DISP_CD = 18, DISP_NM = 19, STATUS = 20
     Private Const FLAGS As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
-    ''' <summary>Classes PC/ノート and 机/木製, storage places 倉庫 and 事務所.</summary>
     Private Shared Sub AddMasters(ByVal objDb As TestDb)
         objDb.Scalar("INSERT INTO BMT074 (EQ_CLASS_CD, EQ_CLASS_NM, CLASS1_CD, CLASS1_NM, CLASS2_CD, CLASS2_NM, DEL_FLG) VALUES " & _
                      "('001001', 'PC ノート', '001', 'PC', '001', 'ノート', 0), ('002001', '机 木製', '002', '机', '001', '木製', 0)")
         objDb.Scalar("INSERT INTO BMT072 (PLACE_CD, KIND_ID, PLACE_NM, PLACE1_CD, PLACE1_NM, DEL_FLG) VALUES ('001', 0, '倉庫', '001', '倉庫', 0), ('002', 0, '事務所', '002', '事務所', 0)")
     End Sub
 
-    ''' <summary>Stored items: 2600001 机 in 倉庫 with an image, 2600002 椅子 disposed.</summary>
+    ' 2600001 机 in 倉庫 with an image, 2600002 椅子 disposed.
     Private Shared Sub AddItems(ByVal objDb As TestDb, ByVal strImage As String)
         objDb.Scalar("INSERT INTO BDT161 (EQ_STK_NO, STATUS, STK_PLACE_CD, MEMO, DISPOSE_DT, DISPOSER_CD) VALUES ('2600001', 0, '001', '" & strImage & "', NULL, NULL), ('2600002', 0, '002', '', #2026/01/10#, '999')")
         objDb.Scalar("INSERT INTO BDT162 (EQ_STK_NO, EQ_DETAIL_NO, EQUIPMENT_ID, EQ_CLASS_CD, EQUIPMENT_NM) VALUES ('2600001', 1, 1, '002001', '机'), ('2600002', 1, 2, '001001', '椅子')")
         objDb.Scalar("INSERT INTO BDT163 (EQ_STK_NO, IO_DETAIL_NO, PLACE_CD) VALUES ('2600001', 1, '001'), ('2600002', 1, '002')")
     End Sub
 
-    ''' <summary>The rows of a table as "a b c,a b c".</summary>
     Private Shared Function Rows(ByVal objDb As TestDb, ByVal strFrom As String, ParamArray strCols As String()) As String
         Return CStr(objDb.Scalar("SELECT GROUP_CONCAT(" & String.Join(" || ' ' || ", strCols) & ") FROM " & strFrom))
     End Function
@@ -49,7 +47,7 @@ Public Class REG161Tests
         Application.DoEvents()
     End Sub
 
-    ''' <summary>A click on a cell, or on a row's header (intCol -1); right by default.</summary>
+    ' A click on a cell, or on a row's header (intCol -1).
     Private Shared Sub Click(ByVal eshSheet As Sheet, ByVal intCol As Integer, ByVal intRow As Integer, Optional ByVal enmButton As MouseButtons = MouseButtons.Right)
         Dim rctCell As Rectangle = Grid(eshSheet).GetCellDisplayRectangle(intCol, intRow, False)
         For Each strEvent As String In {"OnMouseDown", "OnMouseUp"}
@@ -58,7 +56,6 @@ Public Class REG161Tests
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Double-clicks a class or place cell and picks a node in the マスタ一覧 picker.</summary>
     Private Shared Sub Pick(ByVal objAnswer As DialogAnswerer, ByVal eshSheet As Sheet, ByVal intCol As Integer, ByVal intRow As Integer, ByVal strNode As String)
         objAnswer.Forms.Enqueue(Sub(frmOpen As Form)
                                     Dim frmPick As frmLST070 = CType(frmOpen, frmLST070)
@@ -69,7 +66,7 @@ Public Class REG161Tests
         DoubleClickCell(eshSheet, intCol, intRow)
     End Sub
 
-    ''' <summary>A new row as a user fills it: class and place picked, name typed, kind 備品.</summary>
+    ' A new row as a user fills it: class and place picked (マスタ一覧), name typed, kind 備品.
     Private Shared Sub AddRow(ByVal objAnswer As DialogAnswerer, ByVal eshList As Ledger, ByVal intRow As Integer, ByVal strClass As String, ByVal strName As String)
         Pick(objAnswer, eshList, CLS, intRow, strClass)
         TestDb.TypeCell(eshList, NM, intRow, strName)
