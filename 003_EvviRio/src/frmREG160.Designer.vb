@@ -141,6 +141,7 @@ Partial Class frmREG160
         '
         'stsMain
         '
+        Me.stsMain.AutoSize = False
         Me.stsMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripStatusLabel})
         Me.stsMain.Location = New System.Drawing.Point(0, 707)
         Me.stsMain.Name = "stsMain"
