@@ -11,11 +11,10 @@ namespace TORVAVIK.OleDb
         {
             // CreateObject finds the ProgID (a registered COM class, or under Mono a [ProgId] class
             // in the app folder) and throws when there is none.
-            Type t = Microsoft.VisualBasic.Interaction.CreateObject("JRO.JetEngine").GetType();
-            object j = null;
+            object j = Microsoft.VisualBasic.Interaction.CreateObject("JRO.JetEngine");
+            Type t = j.GetType();
             try
             {
-                j = t.InvokeMember(null, System.Reflection.BindingFlags.CreateInstance, null, null, null);
                 // JRO's CompactDatabase fails if the destination file already exists, so a
                 // leftover temp file is removed first.
                 if (File.Exists(destFile)) File.Delete(destFile);
