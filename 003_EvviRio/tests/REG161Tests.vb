@@ -32,13 +32,15 @@ Public Class REG161Tests
         Return String.Join("|", intCols.Select(Function(c) eshList(c, intRow).Text))
     End Function
 
+    ' The image lies in a folder of its own: Mono's file dialog opens on the working folder and makes
+    ' thumbnails of its images on a thread that deadlocks with an Open pressed before it ends.
     Private Shared Function NewImage(ByVal objDb As TestDb) As String
-        Dim strPath As String = Path.Combine(objDb.Folder, "photo.png")
+        Dim strPath As String = Path.Combine(Directory.CreateDirectory(Path.Combine(objDb.Folder, "images")).FullName, "photo.png")
         Call New Bitmap(8, 8).Save(strPath, Imaging.ImageFormat.Png)
         Return strPath
     End Function
 
-    Private Shared Function Grid(ByVal eshSheet As Sheet) As DataGridView
+    Friend Shared Function Grid(ByVal eshSheet As Sheet) As DataGridView
         Return eshSheet.Controls.OfType(Of DataGridView)().First()
     End Function
 
@@ -48,7 +50,7 @@ Public Class REG161Tests
     End Sub
 
     ' A click on a cell, or on a row's header (intCol -1).
-    Private Shared Sub Click(ByVal eshSheet As Sheet, ByVal intCol As Integer, ByVal intRow As Integer, Optional ByVal enmButton As MouseButtons = MouseButtons.Right)
+    Friend Shared Sub Click(ByVal eshSheet As Sheet, ByVal intCol As Integer, ByVal intRow As Integer, Optional ByVal enmButton As MouseButtons = MouseButtons.Right)
         Dim rctCell As Rectangle = Grid(eshSheet).GetCellDisplayRectangle(intCol, intRow, False)
         For Each strEvent As String In {"OnMouseDown", "OnMouseUp"}
             GetType(Control).GetMethod(strEvent, FLAGS).Invoke(Grid(eshSheet), New Object() {New MouseEventArgs(enmButton, 1, rctCell.X + 5, rctCell.Y + 5, 0)})
