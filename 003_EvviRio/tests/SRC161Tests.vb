@@ -179,13 +179,18 @@ Public Class SRC161Tests
             frm.idaPlateIoDt.Value = #1/2/2099#
             frm.btnReg.PerformClick()
             Assert.Equal("2|001|山田|101", objDb.Scalar("SELECT IO_DETAIL_NO || '|' || STAFF_CD || '|' || STAFF_NM || '|' || PLACE_CD FROM BDT163 WHERE PLATE_IO_DT > '2099-01-01 12:00:00'"))
+            ' So does a click on another item of the list; No keeps the item shown, and its row selected.
+            frm.treList.SelectedNode = frm.treList.Nodes(0)
             frm.idaEqIoMemo.Text = "修理"
+            objAnswer.Answers.Enqueue(DialogResult.No)
+            REG161Tests.Click(frm.eshList, 0, 1, MouseButtons.Left)
+            Assert.Equal("片袖机 0 0", frm.iedEquipmentNm.Text & " " & frm.eshList.ActivePosition.Row & " " & String.Join(",", REG161Tests.Grid(frm.eshList).SelectedRows.Cast(Of DataGridViewRow).Select(Function(r) r.Index)))
             objAnswer.Answers.Enqueue(DialogResult.No)
             frm.btnBack.PerformClick()
             Assert.False(frm.IsDisposed)
             frm.btnBack.PerformClick()
             Assert.True(frm.IsDisposed)
-            Assert.Equal(Enumerable.Repeat("保存されていません。よろしいですか？", 3), objAnswer.Messages.Where(Function(s) s.StartsWith("保存")))
+            Assert.Equal(Enumerable.Repeat("保存されていません。よろしいですか？", 4), objAnswer.Messages.Where(Function(s) s.StartsWith("保存")))
         End Using
     End Sub
 

@@ -836,11 +836,18 @@ namespace GrapeCity.Win.ElTabelle
         private void SelectActiveOnly()
         {
             PlaceGridCurrent();
-            if (grid.CurrentCell != null && viewMode == ViewMode.Normal)
+            if (grid.CurrentCell != null)
             {
                 quiet++;
                 grid.ClearSelection();
-                grid.CurrentCell.Selected = true;
+                if (viewMode == ViewMode.Normal)
+                {
+                    grid.CurrentCell.Selected = true;
+                }
+                else
+                {
+                    grid.CurrentCell.OwningRow.Selected = true;
+                }
                 quiet--;
             }
         }
