@@ -74,8 +74,8 @@ namespace TORVAVIK.OleDb
         }
 
         /// <summary>
-        /// Suppressing finalization avoids a second Close from the finalizer once the object is
-        /// disposed.
+        /// Closes the command and connection. The finalizer leaves them to their own finalizers,
+        /// so there is nothing for it to do once the object is disposed.
         /// </summary>
         public void Dispose()
         {
@@ -85,7 +85,11 @@ namespace TORVAVIK.OleDb
 
         protected virtual void Dispose(bool disposing)
         {
-            this.Close();
+            // From the finalizer the command and connection may already be finalized.
+            if (disposing)
+            {
+                this.Close();
+            }
         }
         
         ~OleDbClient()
@@ -97,7 +101,8 @@ namespace TORVAVIK.OleDb
 
         public void Open(string connectString)
         {
-            // Reopening releases the previous command and connection before replacing them.
+            // Reopening releases the previous command and connection, and with them a pending
+            // transaction, before replacing them.
             if (this.IsConnect == true)
             {
                 this.oleDbCommand.Dispose();
@@ -105,6 +110,7 @@ namespace TORVAVIK.OleDb
                 this.oleDbConnection.Dispose();
             }
             this.isConnect = false;
+            this.isBeginTran = false;
 
             this.oleDbConnection = new OleDbConnection();
             this.oleDbConnection.ConnectionString = connectString;
@@ -154,6 +160,7 @@ namespace TORVAVIK.OleDb
                 this.oleDbConnection.Dispose();
             }
             this.isConnect = false;
+            this.isBeginTran = false;
         }
         #endregion
         #region Transaction

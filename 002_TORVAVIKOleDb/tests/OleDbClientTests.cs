@@ -148,10 +148,16 @@ namespace TORVAVIK.OleDb.Tests
             Assert.True(db.Commit());
             Assert.False(db.Commit());
             Assert.Equal(4, db.ExecuteCount("SELECT * FROM SAT004 WHERE KIND_CD = 'EQ_STATUS'"));
+            // A transaction pending at Close or at a reopen ends with its connection.
+            Assert.True(db.BeginTransaction());
             db.Close();
             Assert.False(db.IsConnect);
             db.Open(path, "");
             Assert.Equal("999", db.ExecuteScalar("SELECT USER_CD FROM BMT001"));
+            Assert.True(db.BeginTransaction());
+            db.Open(path, "");
+            Assert.True(db.BeginTransaction());
+            Assert.True(db.Rollback());
 
             Assert.ThrowsAny<Exception>(() => new OleDbClient(path + ".missing", "pw"));
             Assert.False(File.Exists(path + ".missing"));
