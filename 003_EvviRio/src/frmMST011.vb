@@ -322,9 +322,9 @@ GetOut:
         Try
             '========================================================================================================================
             strSql = New StringBuilder
-            ' Saving replaces the row by deleting and re-inserting it. Any BMT011 column that this
-            ' screen does not send is rewritten as NULL or 0, and ISRT_DT is reset to the save
-            ' time.
+            ' Saving replaces the row by deleting and re-inserting it. P_fncInsertUpdate reads the
+            ' BMT011 columns that this screen does not send, and ISRT_DT, beforehand and writes
+            ' them back.
             strSql.Append(vbCrLf).Append("DELETE FROM BMT011 ")
             strSql.Append(vbCrLf).Append("WHERE  COMPANY_CD = " & TORVAVIK.Common.Utility.UtilString.ToSql("*"))
             '========================================================================================================================
@@ -344,7 +344,18 @@ GetOut:
     Private Function P_fncInsertUpdate() As Boolean
 
         Dim strSql As StringBuilder
+        ' Without a stored row: the insert time and user, NULL settings and OUT_ORDER 0.
+        Dim objStored() As Object = {G_objDbClient.Sysdate, G_stcUserInfo.strUserCd, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, 0, DBNull.Value}
         Try
+            '保存済みの設定を退避
+            G_objDbClient.ParametersClear()
+            G_objDbClient.Command.Parameters.AddWithValue("@COMPANY_CD", "*")
+            G_objDbClient.Command.CommandText = "SELECT ISRT_DT, ISRT_USER, AM_FROM, AM_TO, PM_FROM, PM_TO, TRANS_ACCOUNT, TAX_ROUND, SETTLE_M, SETTLE_D, OUT_ORDER, LOGO_FILE_PATH FROM BMT011 WHERE COMPANY_CD = ?"
+            Using objReader As System.Data.Common.DbDataReader = G_objDbClient.Command.ExecuteReader()
+                If objReader.Read Then objReader.GetValues(objStored)
+            End Using
+            G_objDbClient.ParametersClear()
+
             '削除
             P_fncDelete()
 
@@ -391,8 +402,8 @@ GetOut:
             strSql.Append(vbCrLf).Append("    ,NULL")
             strSql.Append(vbCrLf).Append("    ,NOW()")
             strSql.Append(vbCrLf).Append("    ," & ToSql(G_stcUserInfo.strUserCd))
-            strSql.Append(vbCrLf).Append("    ,NOW()")
-            strSql.Append(vbCrLf).Append("    ," & ToSql(G_stcUserInfo.strUserCd))
+            strSql.Append(vbCrLf).Append("    ,?")
+            strSql.Append(vbCrLf).Append("    ,?")
             strSql.Append(vbCrLf).Append("    ," & ToSql(iedCompanyNm.Text))
             strSql.Append(vbCrLf).Append("    ," & ToSql(iedPresidentNm.Text))
             strSql.Append(vbCrLf).Append("    ," & ToSql(iedEnterprise.Text))
@@ -402,22 +413,27 @@ GetOut:
             strSql.Append(vbCrLf).Append("    ," & ToSql(iedAddress3.Text))
             strSql.Append(vbCrLf).Append("    ," & ToSql(iedTel.Text))
             strSql.Append(vbCrLf).Append("    ," & ToSql(iedFax.Text))
-            ' These eight NULLs fill AM_FROM through SETTLE_D, in the order of the column list.
-            strSql.Append(vbCrLf).Append("    ,NULL")
-            strSql.Append(vbCrLf).Append("    ,NULL")
-            strSql.Append(vbCrLf).Append("    ,NULL")
-            strSql.Append(vbCrLf).Append("    ,NULL")
-            strSql.Append(vbCrLf).Append("    ,NULL")
-            strSql.Append(vbCrLf).Append("    ,NULL")
-            strSql.Append(vbCrLf).Append("    ,NULL")
-            strSql.Append(vbCrLf).Append("    ,NULL")
-            strSql.Append(vbCrLf).Append("    ,0")
+            ' These eight parameters fill AM_FROM through SETTLE_D, in the order of the column list.
+            strSql.Append(vbCrLf).Append("    ,?")
+            strSql.Append(vbCrLf).Append("    ,?")
+            strSql.Append(vbCrLf).Append("    ,?")
+            strSql.Append(vbCrLf).Append("    ,?")
+            strSql.Append(vbCrLf).Append("    ,?")
+            strSql.Append(vbCrLf).Append("    ,?")
+            strSql.Append(vbCrLf).Append("    ,?")
+            strSql.Append(vbCrLf).Append("    ,?")
+            strSql.Append(vbCrLf).Append("    ,?")
             strSql.Append(vbCrLf).Append("    ," & ToSql(iedMemo.Text))
-            strSql.Append(vbCrLf).Append("    ,NULL")
+            strSql.Append(vbCrLf).Append("    ,?")
             strSql.Append(vbCrLf).Append(")")
             '========================================================================================================================
 
+            ' The parameters go to the question marks in the order of objStored.
+            For Each objValue As Object In objStored
+                G_objDbClient.Command.Parameters.AddWithValue("@" & G_objDbClient.Command.Parameters.Count, objValue)
+            Next
             G_objDbClient.ExecuteNonQuery(strSql.ToString)
+            G_objDbClient.ParametersClear()
 
             strSql = Nothing
             strSql = New StringBuilder
@@ -437,6 +453,8 @@ GetOut:
 
         Catch
             Throw
+        Finally
+            G_objDbClient.ParametersClear()
         End Try
 
     End Function

@@ -18,6 +18,12 @@ Public Class MST011Tests
             Assert.Equal("山田", objDb.Scalar("SELECT USER_NM FROM BMT001 WHERE USER_CD = '999'"))
             Assert.Equal("山田", G_stcUserInfo.strUserNm)
 
+            ' Settings that this screen does not show, and the insert date, outlive another register.
+            objDb.Scalar("UPDATE BMT011 SET TAX_ROUND = 2, SETTLE_M = 3, SETTLE_D = 20, LOGO_FILE_PATH = 'logo.png', ISRT_DT = #2020/04/01 09:00:00# WHERE COMPANY_CD = '*'")
+            frmInfo.iedTel.Text = "075-765-4321"
+            frmInfo.btnReg.PerformClick()
+            Assert.Equal(1L, objDb.Scalar("SELECT COUNT(*) FROM BMT011 WHERE TAX_ROUND = 2 AND SETTLE_M = 3 AND SETTLE_D = 20 AND LOGO_FILE_PATH = 'logo.png' AND ISRT_DT = #2020/04/01 09:00:00# AND TEL = '075-765-4321'"))
+
             ' クリア empties every field; in Trial the name is required.
             frmInfo.btnClear.PerformClick()
             Assert.Equal("", frmInfo.iedCompanyNm.Text)
