@@ -427,8 +427,8 @@ Public Class frmMST072
                 '一行でもデータが存在する
                 If eshList.Item(LIST_COL_NO.PLACE1_CD, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
                    eshList.Item(LIST_COL_NO.PLACE1_NM, i_row).Text.CompareTo(String.Empty) = 0 Then
-                    ' Level 1 needs both code and name. A row with neither is treated as empty and
-                    ' skipped by every later step.
+                    ' Level 1 needs both code and name. A row with neither is skipped here; the gap
+                    ' check below refuses it when a lower level is filled.
                     Continue For
                 ElseIf eshList.Item(LIST_COL_NO.PLACE1_CD, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
                        Not eshList.Item(LIST_COL_NO.PLACE1_NM, i_row).Text.CompareTo(String.Empty) = 0 Then
@@ -504,8 +504,10 @@ Public Class frmMST072
             lstTemp = New List(Of String) '初期化
             For i_row = 0 To Me.eshList.MaxRows - 1
                 lstTemp.Clear()
+                ' A row with a lower level but no level 1 is checked below, so it is not lost on save.
                 If eshList.Item(LIST_COL_NO.PLACE1_CD, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
-                   eshList.Item(LIST_COL_NO.PLACE1_NM, i_row).Text.CompareTo(String.Empty) = 0 Then
+                   eshList.Item(LIST_COL_NO.PLACE1_NM, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
+                   (eshList.Item(2, i_row).Text & eshList.Item(4, i_row).Text & eshList.Item(6, i_row).Text & eshList.Item(8, i_row).Text).CompareTo(String.Empty) = 0 Then
                     Continue For
                 End If
                 ' lstTemp takes the five codes in level order.
