@@ -714,11 +714,9 @@ Public Class frmREG161
                     Continue For
                 End If
 
+                ' A checked-out item cannot be marked deleted.
                 Select Case UtilNumber.ToInt(eshList(LIST_COL_NO.DEL_FLG, intRowNo).Text)
                     Case 1
-                        Continue For
-
-                    Case Else
                         If UtilNumber.ToInt(eshList(LIST_COL_NO.DEL_FLG, intRowNo).Text) = 1 AndAlso UtilNumber.ToInt(eshList(LIST_COL_NO.STATUS, intRowNo).Text) = 3 Then
                             eshList.Redraw = True
                             G_fncMsgBox("出庫中の備品は日付が正しくありません。", _

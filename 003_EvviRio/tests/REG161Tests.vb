@@ -183,6 +183,15 @@ Public Class REG161Tests
             frm.btnReg.PerformClick()
             Assert.Equal("2600002 2600002 2600002", Rows(objDb, "BDT161", "EQ_STK_NO") & " " & Rows(objDb, "BDT162", "EQ_STK_NO") & " " & Rows(objDb, "BDT163", "EQ_STK_NO"))
             Assert.Equal("2600002|", Cells(eshList, 0, NO) & "|" & Cells(eshList, 1, NO))
+
+            ' A checked-out item is not deleted.
+            objDb.Scalar("UPDATE BDT161 SET STATUS = 3, DISPOSE_DT = NULL WHERE EQ_STK_NO = '2600002'")
+            frm.btnDisplay.PerformClick()
+            Click(eshList, -1, 0)
+            frm.ToolMenuDelete.PerformClick()
+            frm.btnReg.PerformClick()
+            Assert.Equal("出庫中の備品は日付が正しくありません。", objAnswer.Messages.Last())
+            Assert.Equal("2600002", Rows(objDb, "BDT161", "EQ_STK_NO"))
         End Using
     End Sub
 
