@@ -131,8 +131,9 @@ Partial Public Class frmMST074
                     If i <> intNowRowNum Then
                         If Me.eshList.Item(LIST_COL_NO.CLASS1_CD, i).Text <> "" Then
                             strNextRowClassCd = P_fncGetClassCd(i, intNowColNum)
+                            ' A row with a blank level up to here has no name to give.
                             If strNextRowClassCd = "" Then
-                                Exit Sub
+                                Continue For
                             End If
                             If strNowRowClassCd = strNextRowClassCd AndAlso _
                                Me.eshList.Item(intNowColNum + 1, i).Text <> "" Then
@@ -156,7 +157,7 @@ Partial Public Class frmMST074
                             If Me.eshList.Item(LIST_COL_NO.CLASS1_CD, j).Text <> "" Then
                                 strNextRowClassCd = P_fncGetClassCd(j, intNowColNum - 1)
                                 If strNextRowClassCd = "" Then
-                                    Exit Sub
+                                    Continue For
                                 End If
                                 If strNowRowClassCd = strNextRowClassCd Then
                                     Me.eshList.Item(intNowColNum, j).Text = Me.eshList.Item(intNowColNum, intNowRowNum).Text

@@ -46,6 +46,19 @@ Public Class MST074Tests
                 Assert.Equal({"分類2名称", "ノート", "デスクトップ", "タブレット"}, Enumerable.Range(0, 4).Select(Function(r) objSheet.GetRow(r).GetCell(3).StringCellValue))
             End Using
             Assert.Equal(3, objAnswer.Messages.Count)
+
+            ' A row with level 1 alone (row 3) stops neither a code taking its name nor a changed name going on.
+            TestDb.TypeCell(eshList, 0, 3, "1")
+            TestDb.TypeCell(eshList, 0, 4, "1")
+            TestDb.TypeCell(eshList, 2, 4, "4")
+            TestDb.TypeCell(eshList, 3, 4, "スキャナ")
+            TestDb.TypeCell(eshList, 0, 5, "1")
+            TestDb.TypeCell(eshList, 2, 5, "4")
+            eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(4, 5)
+            Assert.Equal("スキャナ", eshList(3, 5).Text)
+            TestDb.TypeCell(eshList, 3, 4, "スキャナー")
+            eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(4, 4)
+            Assert.Equal("スキャナー", eshList(3, 5).Text)
         End Using
     End Sub
 
