@@ -144,6 +144,8 @@ Public Partial Class frmRPT161
             eshListOutPut.UIClearAllSelection()
 
             '取得した行を保持
+            ' Rows are removed from the bottom up, whatever order the blocks were selected in.
+            lstDelRow.Sort()
             lstDelRow.Reverse()
 
             strDelValue = String.Empty
