@@ -68,7 +68,8 @@ Partial Public Class frmSRC161
             P_fncClear(True)
 
             'クラス別分類に切り替え
-            Me.btnTabClass.PerformClick()
+            ' The handler is called itself: a button on a form not shown yet ignores PerformClick.
+            Call btnSwitch_Click(Me.btnTabClass, EventArgs.Empty)
 
             '変更フラグをクリアする
             P_blnChangeFlg = False
