@@ -125,11 +125,11 @@ Partial Public Module modBaseFunction
 
         Try
             G_fncControlVisible = False
-            ' Visibility is set only on the direct children of objArgs.
+            ' Visibility is set on the children of objArgs and, through containers, on theirs.
             For Each ctlCntrl As Control In objArgs.Controls
                 ctlCntrl.Visible = blnVisible
                 If ctlCntrl.HasChildren Then
-                    G_fncClearControl(ctlCntrl)
+                    G_fncControlVisible(ctlCntrl, blnVisible)
                 End If
             Next ctlCntrl
             G_fncControlVisible = True
