@@ -1441,7 +1441,7 @@ Partial Public Module modBaseFunction
             '右列指定が常にアクティブなときのみ行う
             If intRightColumn > 0 AndAlso intRightColumn < mshtCopySheet.MaxColumns - 1 Then
                 '右から指定列までカラムを削除する
-                mshtCopySheet.RemoveColumn(intRightColumn + 1, mshtCopySheet.MaxColumns - intRightColumn, False)
+                mshtCopySheet.RemoveColumn(intRightColumn + 1, mshtCopySheet.MaxColumns - intRightColumn - 1, False)
             End If
 
             '左列指定が常にアクティブなときのみ行う
