@@ -510,9 +510,9 @@ namespace TORVAVIK.Common.Utility
                     break;
             }
 
-            // The result goes back through double.ToString and is parsed again by ToDecimal, so
+            // The result goes back as text in fixed-point form (ToDecimal reads no exponent), so
             // large values may lose digits between steps.
-            return ret.ToString();
+            return ret.ToString("0.############################");
         }
     }
 }
