@@ -1994,7 +1994,7 @@ Public Class frmREG161
 
             Using drEqNo
                 If drEqNo.Read Then
-                    If lngNewEqNo >= UtilNumber.ToLong(drEqNo.Item("END_NO")) Then
+                    If UtilNumber.ToLong(drEqNo.Item("CRNT_NO")) >= UtilNumber.ToLong(drEqNo.Item("END_NO")) Then
                         lngNewEqNo = UtilNumber.ToLong(drEqNo.Item("START_NO"))
                     Else
                         ' The next number is the stored current number plus one, so 8700000 gives

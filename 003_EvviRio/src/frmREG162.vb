@@ -165,6 +165,7 @@ Public Class frmREG162
                 Call G_objDbClient.Commit()
                 Me.Cursor = Cursors.Default
             Catch ex As Exception
+                Me.Cursor = Cursors.Default
                 Call G_objDbClient.Rollback()
                 Throw
             End Try

@@ -32,9 +32,9 @@ Partial Public Class frmSRC161
             ' 場所名称(表示)
             Me.lblPlaceNm.Tag = String.Empty
 
-            ' For a disposed item or no selection, the detail area is cleared but the list is
-            ' kept, and nothing is made editable.
-            If intStatus = EQ_STATUS.DISPOSAL OrElse strNo.CompareTo(String.Empty) = 0 Then
+            ' For a disposed or unregistered item or no selection, the detail area is cleared but
+            ' the list is kept, and nothing is made editable.
+            If intStatus = EQ_STATUS.DISPOSAL OrElse intStatus = EQ_STATUS.UNREGIST OrElse strNo.CompareTo(String.Empty) = 0 Then
                 Call P_fncClear(False)
                 Return True
             End If

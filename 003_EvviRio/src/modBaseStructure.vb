@@ -307,17 +307,21 @@ Public Module modBaseStructure
         Public Sub Clear()
             ' 初期化
             strMasterName = ""
-            ' Clear leaves strSubTableNm and the four strClass fields untouched, so they keep
-            ' any earlier values. blnDelFlg becomes True.
+            ' Every name becomes empty and blnDelFlg becomes True.
             strCodeNm = ""
             strNameNm = ""
             strSubCodeNm = ""
             strSubNameNm = ""
+            strClassCodeNm = ""
+            strClassNameNm = ""
             strTableNm = ""
+            strSubTableNm = ""
             strCodeColNm = ""
             strNameColNm = ""
             strSubCodeColNm = ""
             strSubNameColNm = ""
+            strClassCodeColNm = ""
+            strClassNameColNm = ""
             blnDelFlg = True
             strDefWhere = ""
             strView = ""
