@@ -19,9 +19,7 @@ namespace TORVAVIK.Common.Utility
         Middle,
 
         // 数値型です
-        Number,
-
-        None = Normal, LikeForward = Front, String_After = Front, String_Both = Middle
+        Number
     }
     #endregion
 
@@ -38,9 +36,7 @@ namespace TORVAVIK.Common.Utility
         Time,
 
         // 日付と時刻を対象範囲含まない最大で抽出します
-        EndTime = 3,
-
-        Ymd = Normal, DayEnd = EndTime
+        EndTime = 3
     }
 
     /// <summary>

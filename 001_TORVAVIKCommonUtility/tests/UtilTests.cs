@@ -12,15 +12,14 @@ namespace TORVAVIK.Common.Utility.Tests
             Assert.Equal("'O''Neil'", "O'Neil".ToSql());
             Assert.Equal(" NULL ", "".ToSql());
             Assert.Equal(" NULL ", UtilString.ToSql((string)null));
-            Assert.Equal("'001'", UtilString.ToSql("001", SqlStringMember.None));
+            Assert.Equal("'001'", UtilString.ToSql("001", SqlStringMember.Normal));
         }
 
         [Fact]
         public void TextToSqlBuildsEachLikeForm()
         {
-            Assert.Equal("'05%'", UtilString.ToSql("05", SqlStringMember.LikeForward));
-            Assert.Equal("'05%'", UtilString.ToSql("05", SqlStringMember.String_After));
-            Assert.Equal("'%机''s%'", UtilString.ToSql("机's", SqlStringMember.String_Both));
+            Assert.Equal("'05%'", UtilString.ToSql("05", SqlStringMember.Front));
+            Assert.Equal("'%机''s%'", UtilString.ToSql("机's", SqlStringMember.Middle));
             Assert.Equal("'%x'", "x".ToSql(2));
             Assert.Equal("'x'", "x".ToSql(0));
         }
@@ -30,9 +29,9 @@ namespace TORVAVIK.Common.Utility.Tests
         {
             DateTime d = new DateTime(2024, 5, 10, 13, 45, 30);
             string sep = d.ToString("yyyy/MM/dd").Substring(4, 1);
-            Assert.Equal(" #2024" + sep + "05" + sep + "10 00:00:00# ", UtilDate.ToSql(d, SqlDateMember.Ymd));
+            Assert.Equal(" #2024" + sep + "05" + sep + "10 00:00:00# ", UtilDate.ToSql(d, SqlDateMember.Normal));
             Assert.Equal(" #2024" + sep + "05" + sep + "10 13:45:00# ", UtilDate.ToSql(d, SqlDateMember.Time));
-            Assert.Equal(" #2024" + sep + "05" + sep + "10 23:59:59# ", UtilDate.ToSql(d, SqlDateMember.DayEnd));
+            Assert.Equal(" #2024" + sep + "05" + sep + "10 23:59:59# ", UtilDate.ToSql(d, SqlDateMember.EndTime));
             Assert.Equal(" NULL ", UtilDate.ToSql("not a date", 0));
         }
 

@@ -35,7 +35,7 @@ namespace TORVAVIK.OleDb.Tests
         private void AddItem(string no, DateTime endDt, string disposeDt)
         {
             db.ExecuteNonQuery("INSERT INTO BDT161 ([EQ_STK_NO],[STK_END_DT],[DISPOSE_DT],[STATUS],[UPDT_DT]) VALUES ('" + no + "',"
-                + UtilDate.ToSql(endDt, SqlDateMember.Ymd) + "," + disposeDt + ",3,NOW())");
+                + UtilDate.ToSql(endDt, SqlDateMember.Normal) + "," + disposeDt + ",3,NOW())");
         }
 
         private long Scalar(string sql)
@@ -47,7 +47,7 @@ namespace TORVAVIK.OleDb.Tests
         public void JetDateLiteralsNowIifIsNullAndCaseFreeTextKeepJetMeaning()
         {
             AddItem("0000001", new DateTime(2024, 5, 10), "NULL");
-            AddItem("0000002", new DateTime(2024, 5, 31), UtilDate.ToSql(new DateTime(2024, 6, 1), SqlDateMember.Ymd));
+            AddItem("0000002", new DateTime(2024, 5, 31), UtilDate.ToSql(new DateTime(2024, 6, 1), SqlDateMember.Normal));
             AddItem("0000003", new DateTime(2024, 6, 1), "NULL");
 
             using (DbDataReader r = db.ExecuteReader("SELECT STK_END_DT, UPDT_DT, IIF(ISNULL(DISPOSE_DT), STATUS, 9) AS ST FROM BDT161 ORDER BY EQ_STK_NO"))
@@ -61,8 +61,8 @@ namespace TORVAVIK.OleDb.Tests
                 Assert.Equal(9L, r["ST"]);
             }
             // frmRPT161's range: From at 00:00:00, To through 23:59:59 of the last day.
-            Assert.Equal(2, Scalar("SELECT COUNT(*) FROM BDT161 WHERE STK_END_DT >= " + UtilDate.ToSql(new DateTime(2024, 5, 10), SqlDateMember.Ymd)
-                + " AND STK_END_DT <= " + UtilDate.ToSql(new DateTime(2024, 5, 31), SqlDateMember.DayEnd)));
+            Assert.Equal(2, Scalar("SELECT COUNT(*) FROM BDT161 WHERE STK_END_DT >= " + UtilDate.ToSql(new DateTime(2024, 5, 10), SqlDateMember.Normal)
+                + " AND STK_END_DT <= " + UtilDate.ToSql(new DateTime(2024, 5, 31), SqlDateMember.EndTime)));
             // Cultures that put '.' for '/' and ':', and text inside quotes left as written.
             Assert.Equal(1, Scalar("SELECT COUNT(*) FROM BDT161 WHERE STK_END_DT = #2024.06.01 00.00.00#"));
             Assert.Equal("NOW() #2024/01/01# ISNULL(x)", db.ExecuteScalar("SELECT 'NOW() #2024/01/01# ISNULL(x)'"));

@@ -1049,7 +1049,7 @@ Public Class frmMST072
 
                 sql.Append(Chr(13) & Chr(10)).Append("( ")
                 ' PLACE_CD is the joined codes from PlaceInfo, not a single cell.
-                sql.Append(Chr(13) & Chr(10)).Append("     ").Append(UtilString.ToSql(rcTmp.sblPlaceCd.ToString, SqlStringMember.None))              'PLACE_CD
+                sql.Append(Chr(13) & Chr(10)).Append("     ").Append(UtilString.ToSql(rcTmp.sblPlaceCd.ToString, SqlStringMember.Normal))              'PLACE_CD
                 sql.Append(Chr(13) & Chr(10)).Append("    ,0 ")                                                                 'DEL_FLG
                 sql.Append(Chr(13) & Chr(10)).Append("    ,NULL ")                                                              'DEL_DT
                 sql.Append(Chr(13) & Chr(10)).Append("    ,NOW()")                                                              'UPDT_DT
@@ -1060,11 +1060,11 @@ Public Class frmMST072
                 ' Substring(1) drops the leading space that PlaceInfo puts before the first name,
                 ' so " A B" is saved as "A B". Every row with blnExists has a level-1 name, so the
                 ' space is always there.
-                sql.Append(Chr(13) & Chr(10)).Append("    ,").Append(UtilString.ToSql(rcTmp.sblPlaceNm.ToString.Substring(1), SqlStringMember.None))  'PLACE_NM
+                sql.Append(Chr(13) & Chr(10)).Append("    ,").Append(UtilString.ToSql(rcTmp.sblPlaceNm.ToString.Substring(1), SqlStringMember.Normal))  'PLACE_NM
                 For j_col = 0 To 9 Step 2
                     ' All five level columns are written from grid text, empty levels included.
-                    sql.Append(Chr(13) & Chr(10)).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(j_col, i_row).Text, SqlStringMember.None))                                'PLACEn_CD
-                    sql.Append(Chr(13) & Chr(10)).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(j_col + 1, i_row).Text, SqlStringMember.None))                            'PLACEn_NM
+                    sql.Append(Chr(13) & Chr(10)).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(j_col, i_row).Text, SqlStringMember.Normal))                                'PLACEn_CD
+                    sql.Append(Chr(13) & Chr(10)).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(j_col + 1, i_row).Text, SqlStringMember.Normal))                            'PLACEn_NM
                 Next j_col
 
                 ' OUT_ORDER is always 0.

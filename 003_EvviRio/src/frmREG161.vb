@@ -1553,7 +1553,7 @@ Public Class frmREG161
                                 ' raw and are quoted by those functions.
                                 htSheetData(entrySheet.Key) = UtilString.ToSql(Nothing)
                             Else
-                                htSheetData(entrySheet.Key) = UtilDate.ToSql(eshList(enmColumnNo, intRowNo).Value, SqlDateMember.Ymd)
+                                htSheetData(entrySheet.Key) = UtilDate.ToSql(eshList(enmColumnNo, intRowNo).Value, SqlDateMember.Normal)
                             End If
 
                         Case LIST_COL_NO.EQUIPMENT_ID
@@ -1815,7 +1815,7 @@ Public Class frmREG161
             strSQL.Append(vbCrLf).Append("    ,0")                              'PLATE_IO_ID
             ' The movement row takes the database date and the current user, not the row's own
             ' staff.
-            strSQL.Append(vbCrLf).Append("    ,").Append(UtilDate.ToSql(G_objDbClient.Sysdate, SqlDateMember.Ymd))      'PLATE_IO_DT
+            strSQL.Append(vbCrLf).Append("    ,").Append(UtilDate.ToSql(G_objDbClient.Sysdate, SqlDateMember.Normal))      'PLATE_IO_DT
             strSQL.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(G_stcUserInfo.strUserCd)) 'STAFF_CD
             strSQL.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(G_stcUserInfo.strUserNm)) 'STAFF_NM
             strSQL.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(CStr(ht(frmREG161.LIST_COL_NO.STK_PLACE_CD.ToString)))) 'PLACE_CD

@@ -922,7 +922,7 @@ Public Partial Class frmRPT161
                 sbSerchSQL.Append(IIf(sbSerchSQL.Length = 0, vbCrLf & "WHERE ", vbCrLf & "  AND "))
                 ' DayEnd makes the upper bound cover the whole last day, not just its first
                 ' instant.
-                sbSerchSQL.Append("STK_END_DT <= ").Append(idaStkEndDtTo.ToSql(TORVAVIK.Common.Utility.SqlDateMember.DayEnd))
+                sbSerchSQL.Append("STK_END_DT <= ").Append(idaStkEndDtTo.ToSql(TORVAVIK.Common.Utility.SqlDateMember.EndTime))
             End If
             ' Unless disposed items are asked for, only rows without a DISPOSE_DT are kept.
             If chkDispose.Checked = False Then

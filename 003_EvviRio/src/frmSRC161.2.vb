@@ -173,9 +173,9 @@ Partial Public Class frmSRC161
                 If P_fncGetButtonFocus() = EQ_CATEGORY.EQ_CLASS Then
                     ' The node tag goes through ToSql with LikeForward; the column matched depends
                     ' on which tab button has focus.
-                    _strSelValCdSql = "EQ_CLASS_CD LIKE " & UtilString.ToSql(_strSelValCdNow, SqlStringMember.LikeForward)
+                    _strSelValCdSql = "EQ_CLASS_CD LIKE " & UtilString.ToSql(_strSelValCdNow, SqlStringMember.Front)
                 Else
-                    _strSelValCdSql = "STK_PLACE_CD LIKE " & UtilString.ToSql(_strSelValCdNow, SqlStringMember.LikeForward)
+                    _strSelValCdSql = "STK_PLACE_CD LIKE " & UtilString.ToSql(_strSelValCdNow, SqlStringMember.Front)
                 End If
             End If
 

@@ -63,13 +63,13 @@ Partial Public Class frmSRC161
                 ' An empty search box adds no condition, so with every box empty all undisposed
                 ' items are listed.
                 If iedSrcEqStkNo.Text.CompareTo(String.Empty) <> 0 Then
-                    .Append(vbNewLine).Append("  AND BDT161.EQ_STK_NO LIKE ").Append(ToSql(iedSrcEqStkNo.Text, SqlStringMember.String_After))
+                    .Append(vbNewLine).Append("  AND BDT161.EQ_STK_NO LIKE ").Append(ToSql(iedSrcEqStkNo.Text, SqlStringMember.Front))
                 End If
                 If iedSrcEquipmentNm.Text.CompareTo(String.Empty) <> 0 Then
-                    .Append(vbNewLine).Append("  AND BDT162.EQUIPMENT_NM LIKE ").Append(ToSql(iedSrcEquipmentNm.Text, SqlStringMember.String_Both))
+                    .Append(vbNewLine).Append("  AND BDT162.EQUIPMENT_NM LIKE ").Append(ToSql(iedSrcEquipmentNm.Text, SqlStringMember.Middle))
                 End If
                 If iedSrcModelNo.Text.CompareTo(String.Empty) <> 0 Then
-                    .Append(vbNewLine).Append("  AND BDT162.MODEL_NO LIKE ").Append(ToSql(iedSrcModelNo.Text, SqlStringMember.String_Both))
+                    .Append(vbNewLine).Append("  AND BDT162.MODEL_NO LIKE ").Append(ToSql(iedSrcModelNo.Text, SqlStringMember.Middle))
                 End If
                 ' The combo is used only when an item is selected and its text is not empty. The
                 ' item value is appended without quoting, so it must be numeric.

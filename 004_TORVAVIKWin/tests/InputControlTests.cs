@@ -54,7 +54,7 @@ namespace TORVAVIK.Win.Tests
                 date.Value = new DateTime(2024, 4, 1, 13, 31, 20);
                 string sep = new DateTime(2024, 4, 1).ToString("yyyy/MM/dd").Substring(4, 1);
                 Assert.Equal(" #2024" + sep + "04" + sep + "01 00:00:00# ", date.ToSql());
-                Assert.Equal(" #2024" + sep + "04" + sep + "01 23:59:59# ", date.ToSql(SqlDateMember.DayEnd));
+                Assert.Equal(" #2024" + sep + "04" + sep + "01 23:59:59# ", date.ToSql(SqlDateMember.EndTime));
             }
         }
 
