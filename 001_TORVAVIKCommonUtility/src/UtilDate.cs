@@ -91,19 +91,19 @@ namespace TORVAVIK.Common.Utility
             string retVal = "";
             switch (dateToStringMember)
             {
-                case 3:
+                case (int)DateToStringMember.yyMMdd:
                     retVal = ToString(args, DateToStringMember.yyMMdd);
                     break;
 
-                case 2:
+                case (int)DateToStringMember.yyMMddHHmm:
                     retVal = ToString(args, DateToStringMember.yyMMddHHmm);
                     break;
 
-                case 1:
+                case (int)DateToStringMember.yyyyMMdd:
                     retVal = ToString(args, DateToStringMember.yyyyMMdd);
                     break;
 
-                case 0:
+                case (int)DateToStringMember.yyyyMMddHHmm:
                     retVal = ToString(args, DateToStringMember.yyyyMMddHHmm);
                     break;
             }
@@ -242,12 +242,12 @@ namespace TORVAVIK.Common.Utility
             switch (sqlDateMember)
             {
                 // 時刻指定した日付で取得します(秒まで)
-                case 1:
+                case (int)SqlDateMember.Time:
                     retVal = ToSql(args, SqlDateMember.Time);
                     break;
 
                 // 時刻指定未満の日付で取得します(秒まで)
-                case 3:
+                case (int)SqlDateMember.EndTime:
                     retVal = ToSql(args, SqlDateMember.EndTime);
                     break;
 

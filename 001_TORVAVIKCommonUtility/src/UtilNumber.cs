@@ -248,7 +248,7 @@ namespace TORVAVIK.Common.Utility
         {
             // Math.Pow returns a double, so 10^pos is converted to decimal. A negative pos rounds
             // to tens, hundreds and so on.
-            return (Math.Truncate(ToDecimal(args) * ToDecimal(Math.Pow(10, pos)) + Math.Sign(ToDecimal(args)) * ToDecimal(0.5))) / ToDecimal(Math.Pow(10, pos));
+            return (Math.Truncate(ToDecimal(args) * ToDecimal(Math.Pow(10, pos)) + Math.Sign(ToDecimal(args)) * 0.5m)) / ToDecimal(Math.Pow(10, pos));
         }
         public static object DecRound(object args)
         {
@@ -477,7 +477,7 @@ namespace TORVAVIK.Common.Utility
             return retVal;
         }
 
-        private static string CalcFormulaChildSub(byte calc, string tmp1, string tmp2)
+        private static string CalcFormulaChildSub(byte calc, string left, string right)
         {
             double ret = 0;
 
@@ -487,26 +487,26 @@ namespace TORVAVIK.Common.Utility
                 case 1:
                     // Arithmetic is done in decimal to avoid binary rounding, then returned as a
                     // double string for the next step.
-                    ret = ToDouble(ToDecimal(tmp1) + ToDecimal(tmp2));
+                    ret = ToDouble(ToDecimal(left) + ToDecimal(right));
                     break;
                 // 引き算
                 case 2:
-                    ret = ToDouble(ToDecimal(tmp1) - ToDecimal(tmp2));
+                    ret = ToDouble(ToDecimal(left) - ToDecimal(right));
                     break;
                 // 割り算
                 case 3:
-                    if (ToDecimal(tmp2) == 0)
+                    if (ToDecimal(right) == 0)
                     {
                         ret = 0;
                     }
                     else
                     {
-                        ret = ToDouble(ToDecimal(tmp1) / ToDecimal(tmp2));
+                        ret = ToDouble(ToDecimal(left) / ToDecimal(right));
                     }
                     break;
                 // 掛け算
                 case 4:
-                    ret = ToDouble(ToDecimal(tmp1) * ToDecimal(tmp2));
+                    ret = ToDouble(ToDecimal(left) * ToDecimal(right));
                     break;
             }
 

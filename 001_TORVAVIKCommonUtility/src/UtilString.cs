@@ -42,17 +42,17 @@ namespace TORVAVIK.Common.Utility
                         case SqlStringMember.Front:
                             // The wildcard is added after escaping, so a % typed by the caller is
                             // never doubled.
-                            retVal = "'" + args.Replace("'", "''").ToString() + "%'";
+                            retVal = "'" + args.Replace("'", "''") + "%'";
                             break;
 
                         // 後方一致です
                         case SqlStringMember.Backward:
-                            retVal = "'%" + args.Replace("'", "''").ToString() + "'";
+                            retVal = "'%" + args.Replace("'", "''") + "'";
                             break;
 
                         // 部分一致です
                         case SqlStringMember.Middle:
-                            retVal = "'%" + args.Replace("'", "''").ToString() + "%'";
+                            retVal = "'%" + args.Replace("'", "''") + "%'";
                             break;
 
                         // ToSqlで引数が空文字でNullが返ってくるのはおかしいと思われるので
@@ -65,7 +65,7 @@ namespace TORVAVIK.Common.Utility
                             }
                             else
                             {
-                                retVal = "'" + args.Replace("'", "''").ToString() + "'";
+                                retVal = "'" + args.Replace("'", "''") + "'";
                             }
                             break;
                     }
@@ -82,22 +82,22 @@ namespace TORVAVIK.Common.Utility
 
                         // 前方一致です
                         case SqlStringMember.Front:
-                            retVal = "'" + args.Replace("'", "''").ToString() + "%'";
+                            retVal = "'" + args.Replace("'", "''") + "%'";
                             break;
 
                         // 後方一致です
                         case SqlStringMember.Backward:
-                            retVal = "'%" + args.Replace("'", "''").ToString() + "'";
+                            retVal = "'%" + args.Replace("'", "''") + "'";
                             break;
 
                         // 部分一致です
                         case SqlStringMember.Middle:
-                            retVal = "'%" + args.Replace("'", "''").ToString() + "%'";
+                            retVal = "'%" + args.Replace("'", "''") + "%'";
                             break;
 
 
                         default:
-                            retVal = "'" + args.Replace("'", "''").ToString() + "'";
+                            retVal = "'" + args.Replace("'", "''") + "'";
                             break;
                     }
                 }
@@ -124,22 +124,22 @@ namespace TORVAVIK.Common.Utility
             switch (sqlStringMember)
             {
                 // 数値型です
-                case 4:
+                case (int)SqlStringMember.Number:
                     retVal = ToSql(args, SqlStringMember.Number);
                     break;
 
                 // 前方一致です
-                case 1:
+                case (int)SqlStringMember.Front:
                     retVal = ToSql(args, SqlStringMember.Front);
                     break;
 
                 // 後方一致です
-                case 2:
+                case (int)SqlStringMember.Backward:
                     retVal = ToSql(args, SqlStringMember.Backward);
                     break;
 
                 // 部分一致です
-                case 3:
+                case (int)SqlStringMember.Middle:
                     retVal = ToSql(args, SqlStringMember.Middle);
                     break;
 
@@ -209,7 +209,7 @@ namespace TORVAVIK.Common.Utility
         public static string ToCsv(string args)
         {
             return "\"" +
-                   args.Replace("\"", "\"\"").ToString() +
+                   args.Replace("\"", "\"\"") +
                    "\"";
         }
 
@@ -363,7 +363,7 @@ namespace TORVAVIK.Common.Utility
                     message += title;
                     message += data.ToString().Trim();
                     message += foot;
-                    message += new String(char.Parse(" "), space);
+                    message += new String(' ', space);
                 }
             }
 
@@ -388,11 +388,11 @@ namespace TORVAVIK.Common.Utility
                 formatString = "0";
                 if (dec > 0)
                 {
-                    formatString = formatString + "." + "0".PadRight(dec, "0".ToCharArray()[0]);
+                    formatString = formatString + "." + "0".PadRight(dec, '0');
                 }
                 // The pad width counts the "0", the "." and the decimals, so dec takes characters
                 // away from the integer part.
-                formatString = formatString.PadLeft(length, "#".ToCharArray()[0]);
+                formatString = formatString.PadLeft(length, '#');
                 formatString = formatString.Replace("###0", "#,##0");
                 // Each pass moves a comma three places to the left until no group of four #
                 // remains before a comma.
