@@ -11,8 +11,8 @@ namespace TORVAVIK.OleDb
         {
             // CreateObject finds the ProgID (a registered COM class, or under Mono a [ProgId] class
             // in the app folder) and throws when there is none.
-            object j = Microsoft.VisualBasic.Interaction.CreateObject("JRO.JetEngine");
-            Type t = j.GetType();
+            object jetEngine = Microsoft.VisualBasic.Interaction.CreateObject("JRO.JetEngine");
+            Type t = jetEngine.GetType();
             try
             {
                 // JRO's CompactDatabase fails if the destination file already exists, so a
@@ -21,7 +21,7 @@ namespace TORVAVIK.OleDb
                 t.InvokeMember(
                     "CompactDatabase",
                     System.Reflection.BindingFlags.InvokeMethod,
-                    null, j, new object[]
+                    null, jetEngine, new object[]
                         {
                             sourceConnection,
                             destConnection
@@ -39,7 +39,7 @@ namespace TORVAVIK.OleDb
             }
             finally
             {
-                ReleaseComObject(j);
+                ReleaseComObject(jetEngine);
             }
         }
 
