@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>Job 6: マスタ一覧 (frmLST070), the place and class picker of 備品登録 and 備品管理.</summary>
+''' <summary>マスタ一覧 (frmLST070), the place and class picker of 備品登録 and 備品管理.</summary>
 Public Class LST070Tests
 
     Private Const FLAGS As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance

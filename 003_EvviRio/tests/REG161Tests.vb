@@ -3,7 +3,7 @@ Imports GrapeCity.Win.ElTabelle
 Imports NPOI.HSSF.UserModel
 Imports Ledger = TORVAVIK.Win.Controls.SheetEx
 
-''' <summary>Jobs 7 and 12: 備品登録 (frmREG161) and its barcode labels.</summary>
+''' <summary>備品登録 (frmREG161) and its barcode labels.</summary>
 Public Class REG161Tests
 
     ' The sheet's columns (frmREG161.LIST_COL_NO).

@@ -1,6 +1,6 @@
 Imports NPOI.HSSF.UserModel
 
-''' <summary>Job 9: 備品管理（バーコード版） (frmREG162): a number, then a place, each ended by the scanner's Enter.</summary>
+''' <summary>備品管理（バーコード版） (frmREG162): a number, then a place, each ended by the scanner's Enter.</summary>
 Public Class REG162Tests
 
     ''' <summary>Two items in the storage place 001 (倉庫); 101 (会議室) is a place of use.</summary>

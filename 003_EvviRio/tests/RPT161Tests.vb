@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports NPOI.HSSF.UserModel
 Imports NPOI.SS.UserModel
 
-''' <summary>Job 10: 備品管理台帳 (the ledger workbook); job 11: ISJexインターフェース.</summary>
+''' <summary>備品管理台帳 (the ledger workbook); ISJexインターフェース.</summary>
 Public Class RPT161Tests
 
     ''' <summary>Two places, two classes, four items (one disposed, one out).</summary>
