@@ -244,7 +244,7 @@ Public Class frmREG161
                         ' rule selects KIND_ID 1 or 0 at the place-name lookup and at the place
                         ' existence check. Keep all three in step, or a place chosen here will
                         ' fail validation on save.
-                        If eshList.Rows(intRowNo).Tag IsNot Nothing AndAlso UtilNumber.ToInt(eshList(LIST_COL_NO.STATUS, intRowNo).Text) = 3 Then
+                        If eshList.Rows(intRowNo).Tag IsNot Nothing AndAlso UtilNumber.ToInt(eshList(LIST_COL_NO.STATUS, intRowNo).Text) = EQ_STATUS.OUT Then
                             enmCategory = EQ_CATEGORY.USE
                         Else
                             enmCategory = EQ_CATEGORY.STOCK
@@ -717,7 +717,7 @@ Public Class frmREG161
                 ' A checked-out item cannot be marked deleted.
                 Select Case UtilNumber.ToInt(eshList(LIST_COL_NO.DEL_FLG, intRowNo).Text)
                     Case 1
-                        If UtilNumber.ToInt(eshList(LIST_COL_NO.DEL_FLG, intRowNo).Text) = 1 AndAlso UtilNumber.ToInt(eshList(LIST_COL_NO.STATUS, intRowNo).Text) = 3 Then
+                        If UtilNumber.ToInt(eshList(LIST_COL_NO.DEL_FLG, intRowNo).Text) = 1 AndAlso UtilNumber.ToInt(eshList(LIST_COL_NO.STATUS, intRowNo).Text) = EQ_STATUS.OUT Then
                             eshList.Redraw = True
                             G_fncMsgBox("出庫中の備品は日付が正しくありません。", _
                                         MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, My.Application.Info.Title)
@@ -840,7 +840,7 @@ Public Class frmREG161
 
                         strWhere = String.Empty
 
-                        If eshList.Rows(intRowNo).Tag IsNot Nothing AndAlso UtilNumber.ToInt(eshList(LIST_COL_NO.STATUS, intRowNo).Text) = 3 Then
+                        If eshList.Rows(intRowNo).Tag IsNot Nothing AndAlso UtilNumber.ToInt(eshList(LIST_COL_NO.STATUS, intRowNo).Text) = EQ_STATUS.OUT Then
                             strWhere = "KIND_ID = " & 1
                         Else
                             strWhere = "KIND_ID = " & 0
@@ -883,7 +883,7 @@ Public Class frmREG161
                     Case Else
                         Dim intKind_ID As Integer = 0
 
-                        If eshList.Rows(intRowNo).Tag IsNot Nothing AndAlso UtilNumber.ToInt(eshList(LIST_COL_NO.STATUS, intRowNo).Text) = 3 Then
+                        If eshList.Rows(intRowNo).Tag IsNot Nothing AndAlso UtilNumber.ToInt(eshList(LIST_COL_NO.STATUS, intRowNo).Text) = EQ_STATUS.OUT Then
                             intKind_ID = 1
                         End If
 
@@ -1443,8 +1443,8 @@ Public Class frmREG161
 
             ' The sheet is padded to at least 50 rows for entry; 12 loaded rows get 38 blank ones.
             ' Blank rows pass the empty-row test and are never saved.
-            If eshSheet.MaxRows < 50 Then
-                eshSheet.MaxRows = 50
+            If eshSheet.MaxRows < LIST_COL_NO.MAX_ROW Then
+                eshSheet.MaxRows = LIST_COL_NO.MAX_ROW
             End If
 
             eshSheet.SetBorder(New Range(0, 0, eshSheet.MaxColumns - 1, eshSheet.MaxRows - 1), New BorderLine(G_stcUserInfo.objSheetLineColor, 7), Borders.All)
