@@ -1914,7 +1914,7 @@ Public Class frmREG161
         Try
             Dim strSQL As System.Text.StringBuilder
             Dim strSubCd As String
-            Dim strEqNoColumn As String
+            Dim strEqNoPrefix As String
             Dim intStartNo As Integer
             Dim intNumberDigit As Integer
             Dim lngNewEqNo As Long
@@ -1931,15 +1931,15 @@ Public Class frmREG161
             intNumberDigit = UtilNumber.ToInt(G_fncGetSystemConfig("NUMBER_DIGIT", "BDT161", 1))
             If intStartNo = 0 Then
                 datSysdate = G_objDbClient.Sysdate()
-                strEqNoColumn = datSysdate.ToString("yy")
+                strEqNoPrefix = datSysdate.ToString("yy")
             Else
                 datSysdate = G_objDbClient.Sysdate()
                 intSettleYear = G_fncGetSettleYear(datSysdate, 0)
-                strEqNoColumn = intSettleYear.ToString("0000").Substring(2, 2)
+                strEqNoPrefix = intSettleYear.ToString("0000").Substring(2, 2)
 
             End If
             ' Each prefix has its own counter row. Prefix "87" uses SUB_CD "87000".
-            strSubCd = strEqNoColumn & "000"
+            strSubCd = strEqNoPrefix & "000"
 
             strSQL = New System.Text.StringBuilder
             strSQL.Append(" SELECT  COUNT(CODE) AS CNT ")
@@ -1972,9 +1972,9 @@ Public Class frmREG161
                 strSQL.Append(" ( ")
                 strSQL.Append("     'BDT161' ")
                 strSQL.Append("    ,").Append(UtilString.ToSql(strSubCd))
-                strSQL.Append("    ,").Append(UtilNumber.ToLong(strEqNoColumn & "0".PadLeft(intNumberDigit - 2, "0"c)).ToString)
-                strSQL.Append("    ,").Append(UtilNumber.ToLong(strEqNoColumn & "1".PadLeft(intNumberDigit - 2, "0"c)).ToString)
-                strSQL.Append("    ,").Append(UtilNumber.ToLong(strEqNoColumn & "9".PadLeft(intNumberDigit - 2, "9"c)).ToString)
+                strSQL.Append("    ,").Append(UtilNumber.ToLong(strEqNoPrefix & "0".PadLeft(intNumberDigit - 2, "0"c)).ToString)
+                strSQL.Append("    ,").Append(UtilNumber.ToLong(strEqNoPrefix & "1".PadLeft(intNumberDigit - 2, "0"c)).ToString)
+                strSQL.Append("    ,").Append(UtilNumber.ToLong(strEqNoPrefix & "9".PadLeft(intNumberDigit - 2, "9"c)).ToString)
                 strSQL.Append(" ) ")
 
                 G_objDbClient.ExecuteNonQuery(strSQL.ToString)
