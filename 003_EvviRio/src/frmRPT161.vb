@@ -751,11 +751,11 @@ Public Partial Class frmRPT161
             sbSQL.Append(vbCrLf).Append("        ,TMP402.VALUE1       AS STATUS_NM")
             '単位別項目
             Dim enmStaus As EQ_STATUS
-            ' The literal cases follow the EQ_CATEGORY values. 5 groups by equipment class. 0 and
-            ' 1 group by place and also filter on status and on the BMT072 place kind. Every other
+            ' The cases are EQ_CATEGORY values. EQ_CLASS groups by equipment class. STOCK and USE
+            ' group by place and also filter on status and on the BMT072 place kind. Every other
             ' unit gets an empty key and no grouping.
             Select Case enmCategory
-                Case 5
+                Case EQ_CATEGORY.EQ_CLASS
                     sbSQL.Append(vbCrLf).Append("        ,BMT074.EQ_CLASS_CD  AS KEY_CODE")
                     sbSQL.Append(vbCrLf).Append("        ,BMT074.EQ_CLASS_NM  AS KEY_VALUE")
                     sbSQL.Append(vbCrLf).Append("FROM")
@@ -804,7 +804,7 @@ Public Partial Class frmRPT161
                     ' Rows with a DISPOSE_DT take their status label from FLG_ID 9 instead of
                     ' their STATUS value.
                     sbSQL.Append(vbCrLf).Append("        ON ( IIF( ISNULL( BDT161.DISPOSE_DT ), BDT161.STATUS, 9 ) = TMP402.FLG_ID ))")
-                Case 0, 1
+                Case EQ_CATEGORY.STOCK, EQ_CATEGORY.USE
                     ' Only 0 and 1 reach this branch. Anything other than STOCK is treated as OUT.
                     If enmCategory = EQ_CATEGORY.STOCK Then
                         enmStaus = EQ_STATUS.STOCK
@@ -937,11 +937,11 @@ Public Partial Class frmRPT161
             Dim sbOrderSql As New System.Text.StringBuilder
             Dim strOrdColNm As String = ""
             Select Case enmCategory
-                Case 5
+                Case EQ_CATEGORY.EQ_CLASS
                     sbOrderSql.Append(IIf(sbOrderSql.Length = 0, vbCrLf & "     ", vbCrLf & "    ,"))
                     sbOrderSql.Append("EQ_CLASS_CD")
                     strOrdColNm = "EQ_CLASS_CD"
-                Case 0, 1
+                Case EQ_CATEGORY.STOCK, EQ_CATEGORY.USE
                     sbOrderSql.Append(IIf(sbOrderSql.Length = 0, vbCrLf & "     ", vbCrLf & "    ,"))
                     sbOrderSql.Append("STK_PLACE_CD")
                     strOrdColNm = "STK_PLACE_CD"
