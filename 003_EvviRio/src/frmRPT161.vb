@@ -159,7 +159,7 @@ Public Partial Class frmRPT161
                 ' The base row is found by CODE and only the first match is re-enabled, so CODE
                 ' has to be unique in the base list.
                 For ii = 0 To eshListBase.MaxRows - 1
-                    If eshListBase(LIST_COL_NO.CODE, ii).Text.ToString.CompareTo(strDelValue) = 0 Then
+                    If eshListBase(LIST_COL_NO.CODE, ii).Text.CompareTo(strDelValue) = 0 Then
                         eshListBase.Rows(ii).Enabled = True
                         Exit For
                     End If
@@ -345,7 +345,7 @@ Public Partial Class frmRPT161
             eshListOutPut.RemoveRow(intSelectedRow, False)
             '選択項目のマークをはずす
             For i = 0 To eshListBase.MaxRows - 1
-                If eshListBase(LIST_COL_NO.CODE, i).Text.ToString.CompareTo(strSetFldNm) = 0 Then
+                If eshListBase(LIST_COL_NO.CODE, i).Text.CompareTo(strSetFldNm) = 0 Then
                     eshListBase.Rows(i).Enabled = True
                     Exit For
                 End If
