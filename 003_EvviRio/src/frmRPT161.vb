@@ -73,7 +73,7 @@ Public Partial Class frmRPT161
     ''' <remarks></remarks>
     Private Sub btnAdd_Click( _
         ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click
-        Dim intCNT As Integer = 0
+        Dim intInsertRow As Integer = 0
         Try
             Dim aryBlock() As GrapeCity.Win.ElTabelle.Range
             Dim rngBlock As GrapeCity.Win.ElTabelle.Range
@@ -86,7 +86,7 @@ Public Partial Class frmRPT161
             For Each rngBlock In aryBlock
                 For i = rngBlock.TopRow To rngBlock.BottomRow
                     '削除フラグを見る その項目が出力されていない場合、出力する
-                    intCNT = eshListOutPut.ActivePosition.Row + 1
+                    intInsertRow = eshListOutPut.ActivePosition.Row + 1
 
                     ' A disabled base row is already in the output list. Skipping it keeps each
                     ' CODE in the output at most once.
@@ -95,13 +95,13 @@ Public Partial Class frmRPT161
                     End If
                     '挿入
                     eshListOutPut.MaxRows += 1
-                    eshListOutPut.InsertRow(intCNT, True)
-                    eshListOutPut(LIST_COL_NO.COL_HEADER, intCNT).Text = eshListBase(LIST_COL_NO.COL_HEADER, i).Text
-                    eshListOutPut(LIST_COL_NO.CODE, intCNT).Text = eshListBase(LIST_COL_NO.CODE, i).Text
-                    eshListOutPut(LIST_COL_NO.FILD_NM, intCNT).Text = eshListBase(LIST_COL_NO.FILD_NM, i).Text
-                    eshListOutPut(LIST_COL_NO.WIDTH, intCNT).Text = eshListBase(LIST_COL_NO.WIDTH, i).Text
-                    eshListOutPut(LIST_COL_NO.OUT_ORDER, intCNT).Text = eshListBase(LIST_COL_NO.OUT_ORDER, i).Text
-                    eshListOutPut.ActivePosition = New GrapeCity.Win.ElTabelle.Position(0, intCNT)
+                    eshListOutPut.InsertRow(intInsertRow, True)
+                    eshListOutPut(LIST_COL_NO.COL_HEADER, intInsertRow).Text = eshListBase(LIST_COL_NO.COL_HEADER, i).Text
+                    eshListOutPut(LIST_COL_NO.CODE, intInsertRow).Text = eshListBase(LIST_COL_NO.CODE, i).Text
+                    eshListOutPut(LIST_COL_NO.FILD_NM, intInsertRow).Text = eshListBase(LIST_COL_NO.FILD_NM, i).Text
+                    eshListOutPut(LIST_COL_NO.WIDTH, intInsertRow).Text = eshListBase(LIST_COL_NO.WIDTH, i).Text
+                    eshListOutPut(LIST_COL_NO.OUT_ORDER, intInsertRow).Text = eshListBase(LIST_COL_NO.OUT_ORDER, i).Text
+                    eshListOutPut.ActivePosition = New GrapeCity.Win.ElTabelle.Position(0, intInsertRow)
                     'マークをつける
                     eshListBase.Rows(i).Enabled = False
                 Next
@@ -293,7 +293,7 @@ Public Partial Class frmRPT161
         ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.ClickEventArgs) _
         Handles eshListBase.CellDoubleClick
         Dim intSelectedRow As Integer = e.Row
-        Dim intCNT As Integer
+        Dim intInsertRow As Integer
 
         Try
             'マークがついている場合は何もしない
@@ -301,17 +301,17 @@ Public Partial Class frmRPT161
 
             '出力項目に追加
             '選択行の下へ入れる
-            intCNT = eshListOutPut.ActivePosition.Row + 1
+            intInsertRow = eshListOutPut.ActivePosition.Row + 1
             eshListOutPut.Redraw = False
             '挿入
             eshListOutPut.MaxRows += 1
-            eshListOutPut.InsertRow(intCNT, True)
-            eshListOutPut(LIST_COL_NO.COL_HEADER, intCNT).Text = eshListBase(LIST_COL_NO.COL_HEADER, intSelectedRow).Text
-            eshListOutPut(LIST_COL_NO.CODE, intCNT).Text = eshListBase(LIST_COL_NO.CODE, intSelectedRow).Text
-            eshListOutPut(LIST_COL_NO.FILD_NM, intCNT).Text = eshListBase(LIST_COL_NO.FILD_NM, intSelectedRow).Text
-            eshListOutPut(LIST_COL_NO.WIDTH, intCNT).Text = eshListBase(LIST_COL_NO.WIDTH, intSelectedRow).Text
-            eshListOutPut(LIST_COL_NO.OUT_ORDER, intCNT).Text = eshListBase(LIST_COL_NO.OUT_ORDER, intSelectedRow).Text
-            eshListOutPut.ActivePosition = New GrapeCity.Win.ElTabelle.Position(0, intCNT)
+            eshListOutPut.InsertRow(intInsertRow, True)
+            eshListOutPut(LIST_COL_NO.COL_HEADER, intInsertRow).Text = eshListBase(LIST_COL_NO.COL_HEADER, intSelectedRow).Text
+            eshListOutPut(LIST_COL_NO.CODE, intInsertRow).Text = eshListBase(LIST_COL_NO.CODE, intSelectedRow).Text
+            eshListOutPut(LIST_COL_NO.FILD_NM, intInsertRow).Text = eshListBase(LIST_COL_NO.FILD_NM, intSelectedRow).Text
+            eshListOutPut(LIST_COL_NO.WIDTH, intInsertRow).Text = eshListBase(LIST_COL_NO.WIDTH, intSelectedRow).Text
+            eshListOutPut(LIST_COL_NO.OUT_ORDER, intInsertRow).Text = eshListBase(LIST_COL_NO.OUT_ORDER, intSelectedRow).Text
+            eshListOutPut.ActivePosition = New GrapeCity.Win.ElTabelle.Position(0, intInsertRow)
             '選択項目に
             eshListBase.Rows(intSelectedRow).Enabled = False
         Catch ex As Exception
@@ -334,18 +334,18 @@ Public Partial Class frmRPT161
         Handles eshListOutPut.CellDoubleClick
         Dim intSelectedRow As Integer = e.Row
         Dim i As Integer
-        Dim strSetFldNm As String
+        Dim strDelValue As String
 
         Try
             ' CODE is read before the row is removed, so the matching base row can still be
             ' re-enabled.
-            strSetFldNm = eshListOutPut(LIST_COL_NO.CODE, intSelectedRow).Text
+            strDelValue = eshListOutPut(LIST_COL_NO.CODE, intSelectedRow).Text
             eshListOutPut.Redraw = False
             '出力行からはずす
             eshListOutPut.RemoveRow(intSelectedRow, False)
             '選択項目のマークをはずす
             For i = 0 To eshListBase.MaxRows - 1
-                If eshListBase(LIST_COL_NO.CODE, i).Text.CompareTo(strSetFldNm) = 0 Then
+                If eshListBase(LIST_COL_NO.CODE, i).Text.CompareTo(strDelValue) = 0 Then
                     eshListBase.Rows(i).Enabled = True
                     Exit For
                 End If
