@@ -55,7 +55,7 @@ Public Class frmLST070
         Try
         Catch ex As Exception
             '例外が発生した時の処理
-            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & (Microsoft.VisualBasic.ChrW(13) & Microsoft.VisualBasic.ChrW(10)) & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
+            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
         End Try
     End Sub
 #End Region
@@ -107,7 +107,7 @@ Public Class frmLST070
             End If
         Catch ex As Exception
             '例外が発生した時の処理
-            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & (Microsoft.VisualBasic.ChrW(13) & Microsoft.VisualBasic.ChrW(10)) & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
+            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
         End Try
     End Sub
 #End Region
@@ -139,7 +139,7 @@ Public Class frmLST070
 
         Catch ex As Exception
             '例外が発生した時の処理
-            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & (Microsoft.VisualBasic.ChrW(13) & Microsoft.VisualBasic.ChrW(10)) & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
+            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
         End Try
     End Sub
 #End Region
@@ -155,7 +155,7 @@ Public Class frmLST070
             treList.Visible = True
         Catch ex As Exception
             '例外が発生した時の処理
-            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & (Microsoft.VisualBasic.ChrW(13) & Microsoft.VisualBasic.ChrW(10)) & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
+            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -172,7 +172,7 @@ Public Class frmLST070
             treList.Visible = True
         Catch ex As Exception
             '例外が発生した時の処理
-            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & (Microsoft.VisualBasic.ChrW(13) & Microsoft.VisualBasic.ChrW(10)) & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
+            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -186,7 +186,7 @@ Public Class frmLST070
             P_fncSelectNode(treList.SelectedNode)
         Catch ex As Exception
             '例外が発生した時の処理
-            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & (Microsoft.VisualBasic.ChrW(13) & Microsoft.VisualBasic.ChrW(10)) & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
+            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
         End Try
     End Sub
 #End Region
@@ -199,7 +199,7 @@ Public Class frmLST070
 
         Catch ex As Exception
             '例外が発生した時の処理
-            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & (Microsoft.VisualBasic.ChrW(13) & Microsoft.VisualBasic.ChrW(10)) & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
+            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
         End Try
     End Sub
 #End Region
@@ -211,7 +211,7 @@ Public Class frmLST070
             P_fncSelectNode(treList.SelectedNode)
         Catch ex As Exception
             '例外が発生した時の処理
-            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & (Microsoft.VisualBasic.ChrW(13) & Microsoft.VisualBasic.ChrW(10)) & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
+            G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
         End Try
     End Sub
 #End Region
