@@ -245,7 +245,7 @@ CREATE TABLE SAT004 (
     PRIMARY KEY (KIND_CD, FLG_ID)
 );
 
--- Seed: only what the jobs need and no screen can enter. No ISJCAL_TYPE row: the program runs as Trial.
+-- Seed: only what the program needs and no screen can enter. No ISJCAL_TYPE row: the program runs as Trial.
 
 -- Equipment status: VALUE1 name, VALUE2 back colour, VALUE3 text colour (Win32 0x00BBGGRR, decimal).
 INSERT INTO SAT004 (KIND_CD, FLG_ID, VALUE1, VALUE2, VALUE3, OUT_ORDER) VALUES

@@ -2,7 +2,7 @@ Imports System.Collections.ObjectModel
 Imports System.Reflection
 Imports Microsoft.VisualBasic.ApplicationServices
 
-''' <summary>Job 1: start (database, user and colours, main window) and exit (closed and compacted).</summary>
+''' <summary>Start (database, user and colours, main window) and exit (closed and compacted).</summary>
 Public Class StartTests
 
     Private Shared Sub RaiseAppEvent(ByVal objApp As Object, ByVal strHandler As String, ByVal objArgs As EventArgs)
