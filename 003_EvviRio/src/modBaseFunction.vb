@@ -263,10 +263,6 @@ Partial Public Module modBaseFunction
             ' By default hidden controls are checked too, and blnVisibleOnly True skips them.
             ' Control types not listed below always pass.
             If objArgs.Visible OrElse blnVisibleOnly = False Then
-                Dim mstrMsg As String
-                Dim mintStyle As Integer
-                Dim mstrTitle As String
-
                 Select Case (True)
                     Case TypeOf objArgs Is ComboEx
                         If CType(objArgs, ComboEx).DropDownStyle = ComboBoxStyle.DropDownList Then
@@ -274,10 +270,7 @@ Partial Public Module modBaseFunction
                             ' objNeedColor.
                             If CType(objArgs, ComboEx).BackColor = G_stcUserInfo.objNeedColor AndAlso _
                                 CType(objArgs, ComboEx).SelectedIndex = -1 Then
-                                mstrMsg = strTitle & "を選択してください。"
-                                mintStyle = vbOKOnly + vbExclamation
-                                mstrTitle = My.Application.Info.Title
-                                G_fncMsgBox(mstrMsg, mintStyle, mstrTitle)
+                                G_fncMsgBox(strTitle & "を選択してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                                 ' objParent is shown so the control about to get focus is visible.
                                 ' Focus goes only to enabled controls.
                                 If Not objParent Is Nothing Then objParent.Visible = True
@@ -288,10 +281,7 @@ Partial Public Module modBaseFunction
                                 ' Picking the blank first item from G_fncSetCombo is a real
                                 ' selection, so SelectedIndex is not -1. Only this empty-text test
                                 ' catches it, and only when blnDropDownStyleText is True.
-                                mstrTitle = strTitle & "を選択してください。"
-                                mintStyle = vbOKOnly + vbExclamation
-                                mstrMsg = My.Application.Info.Title
-                                G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                                G_fncMsgBox(strTitle & "を選択してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                                 If Not objParent Is Nothing Then objParent.Visible = True
                                 If (CType(objArgs, ComboEx).Enabled) Then CType(objArgs, ComboEx).Focus()
                                 Exit Function
@@ -299,10 +289,7 @@ Partial Public Module modBaseFunction
                             End If
                         Else
                             If CType(objArgs, ComboEx).BackColor = G_stcUserInfo.objNeedColor AndAlso CType(objArgs, ComboEx).Text = "" Then
-                                mstrTitle = strTitle & "を入力してください。"
-                                mintStyle = vbOKOnly + vbExclamation
-                                mstrMsg = My.Application.Info.Title
-                                G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                                G_fncMsgBox(strTitle & "を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                                 If Not objParent Is Nothing Then objParent.Visible = True
                                 If (CType(objArgs, ComboEx).Enabled) Then CType(objArgs, ComboEx).Focus()
                                 Exit Function
@@ -310,10 +297,7 @@ Partial Public Module modBaseFunction
                         End If
                     Case TypeOf objArgs Is EditEx
                         If CType(objArgs, EditEx).BackColor = G_stcUserInfo.objNeedColor AndAlso CType(objArgs, EditEx).Text = "" Then
-                            mstrTitle = strTitle & "を入力してください。"
-                            mintStyle = vbOKOnly + vbExclamation
-                            mstrMsg = My.Application.Info.Title
-                            G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                            G_fncMsgBox(strTitle & "を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             If Not objParent Is Nothing Then objParent.Visible = True
                             If (CType(objArgs, EditEx).Enabled) Then CType(objArgs, EditEx).Focus()
                             Exit Function
@@ -324,10 +308,7 @@ Partial Public Module modBaseFunction
                         If CType(objArgs, NumberEx).BackColor = G_stcUserInfo.objNeedColor AndAlso _
                             (CType(objArgs, NumberEx).Value Is Nothing OrElse _
                              (CType(objArgs, NumberEx).Value = 0 AndAlso blnZeroNg)) Then
-                            mstrTitle = strTitle & "を入力してください。"
-                            mintStyle = vbOKOnly + vbExclamation
-                            mstrMsg = My.Application.Info.Title
-                            G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                            G_fncMsgBox(strTitle & "を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             If Not objParent Is Nothing Then objParent.Visible = True
                             If (CType(objArgs, NumberEx).Enabled) Then CType(objArgs, NumberEx).Focus()
                             Exit Function
@@ -336,15 +317,9 @@ Partial Public Module modBaseFunction
                         If CType(objArgs, DateEx).BackColor = G_stcUserInfo.objNeedColor AndAlso CType(objArgs, DateEx).Value Is Nothing Then
                             ' With a time control the message names the date part explicitly.
                             If idaTime Is Nothing Then
-                                mstrTitle = strTitle & "を入力してください。"
-                                mintStyle = vbOKOnly + vbExclamation
-                                mstrMsg = My.Application.Info.Title
-                                G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                                G_fncMsgBox(strTitle & "を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             Else
-                                mstrTitle = strTitle & "（日付）を入力してください。"
-                                mintStyle = vbOKOnly + vbExclamation
-                                mstrMsg = My.Application.Info.Title
-                                G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                                G_fncMsgBox(strTitle & "（日付）を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             End If
                             If Not objParent Is Nothing Then objParent.Visible = True
                             If (CType(objArgs, DateEx).Enabled) Then CType(objArgs, DateEx).Focus()
@@ -355,28 +330,19 @@ Partial Public Module modBaseFunction
                         ' carries the required colour.
                         If Not idaTime Is Nothing AndAlso _
                             (idaTime.BackColor = G_stcUserInfo.objNeedColor AndAlso idaTime.Value Is Nothing) Then
-                            mstrTitle = strTitle & "（時間）を入力してください。"
-                            mintStyle = vbOKOnly + vbExclamation
-                            mstrMsg = My.Application.Info.Title
-                            G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                            G_fncMsgBox(strTitle & "（時間）を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             If Not objParent Is Nothing Then objParent.Visible = True
                             If (idaTime.Enabled) Then idaTime.Focus()
                             Exit Function
                         ElseIf CType(objArgs, DateEx).Value Is Nothing AndAlso _
                                (Not idaTime Is Nothing AndAlso idaTime.Value IsNot Nothing) Then
-                            mstrTitle = strTitle & "（日付）を入力してください。"
-                            mintStyle = vbOKOnly + vbExclamation
-                            mstrMsg = My.Application.Info.Title
-                            G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                            G_fncMsgBox(strTitle & "（日付）を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             If Not objParent Is Nothing Then objParent.Visible = True
                             If (CType(objArgs, DateEx).Enabled) Then CType(objArgs, DateEx).Focus()
                             Exit Function
                         ElseIf CType(objArgs, DateEx).Value IsNot Nothing AndAlso _
                                (Not idaTime Is Nothing AndAlso idaTime.Value Is Nothing) Then
-                            mstrTitle = strTitle & "（時間）を入力してください。"
-                            mintStyle = vbOKOnly + vbExclamation
-                            mstrMsg = My.Application.Info.Title
-                            G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                            G_fncMsgBox(strTitle & "（時間）を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             If Not objParent Is Nothing Then objParent.Visible = True
                             If (idaTime.Enabled) Then idaTime.Focus()
                             Exit Function
@@ -402,9 +368,6 @@ Partial Public Module modBaseFunction
             Dim midaReserveDt(1) As DateEx
             Dim mstrReserveDt(1) As String
             G_fncReserveDtCheck = False
-            Dim mstrMsg As String
-            Dim mintStyle As Integer
-            Dim mstrTitle As String
 
             midaReserveDt(0) = idaReserveDt1
             midaReserveDt(1) = idaReserveDt2
@@ -421,10 +384,7 @@ Partial Public Module modBaseFunction
             For intCnt As Integer = 1 To mstrReserveDt.Length - 1
                 If Not (midaReserveDt(intCnt) Is Nothing OrElse midaReserveDt(intCnt).Value Is Nothing) Then
                     If Not mdtmTargetDate Is Nothing AndAlso midaReserveDt(intCnt).Value < mdtmTargetDate Then
-                        mstrMsg = mstrReserveDt(intCnt) & "の日付が正しくありません。"
-                        mintStyle = vbOKOnly + vbExclamation
-                        mstrTitle = My.Application.Info.Title
-                        G_fncMsgBox(mstrMsg, mintStyle, mstrTitle)
+                        G_fncMsgBox(mstrReserveDt(intCnt) & "の日付が正しくありません。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                         If Not objParent Is Nothing Then objParent.Visible = True
                         If (midaReserveDt(intCnt).Enabled) Then midaReserveDt(intCnt).Focus()
                         Exit Function
@@ -475,9 +435,6 @@ Partial Public Module modBaseFunction
                                         ByRef strTitle As String) As Boolean
         Try
             G_fncSheetNeedCheck = False
-            Dim mstrMsg As String
-            Dim mintStyle As Integer
-            Dim mstrTitle As String
 
             ' Only cells with the required colour are tested.
             If objCell.BackColor = G_stcUserInfo.objNeedColor Then
@@ -487,10 +444,7 @@ Partial Public Module modBaseFunction
                             ' Redraw is turned on so the sheet is painted before the message, and
                             ' it is not restored afterwards.
                             eshSheet.Redraw = True
-                            mstrMsg = strTitle & "を入力してください。"
-                            mintStyle = vbOKOnly + vbExclamation
-                            mstrTitle = My.Application.Info.Title
-                            G_fncMsgBox(mstrMsg, mintStyle, mstrTitle)
+                            G_fncMsgBox(strTitle & "を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             ' Focus goes to the sheet, not to the failing cell.
                             eshSheet.Focus()
                             Exit Function
@@ -500,30 +454,21 @@ Partial Public Module modBaseFunction
                         ' G_fncNeedCheck.
                         If objCell.Text = "" OrElse objCell.Value = 0 Then
                             eshSheet.Redraw = True
-                            mstrTitle = strTitle & "を入力してください。"
-                            mintStyle = vbOKOnly + vbExclamation
-                            mstrMsg = My.Application.Info.Title
-                            G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                            G_fncMsgBox(strTitle & "を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             eshSheet.Focus()
                             Exit Function
                         End If
                     Case TypeOf objCell.Editor Is DateEditor
                         If objCell.Text = "" OrElse objCell.Value Is Nothing Then
                             eshSheet.Redraw = True
-                            mstrTitle = strTitle & "を入力してください。"
-                            mintStyle = vbOKOnly + vbExclamation
-                            mstrMsg = My.Application.Info.Title
-                            G_fncMsgBox(mstrTitle, mintStyle, mstrMsg)
+                            G_fncMsgBox(strTitle & "を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             eshSheet.Focus()
                             Exit Function
                         End If
                     Case TypeOf objCell.Editor Is MaskEditor
                         If objCell.Value = "" OrElse objCell.Value Is Nothing Then
                             eshSheet.Redraw = True
-                            mstrMsg = strTitle & "を入力してください。"
-                            mintStyle = vbOKOnly + vbExclamation
-                            mstrTitle = My.Application.Info.Title
-                            G_fncMsgBox(mstrMsg, mintStyle, mstrTitle)
+                            G_fncMsgBox(strTitle & "を入力してください。", vbOKOnly + vbExclamation, My.Application.Info.Title)
                             eshSheet.Focus()
                             Exit Function
                         End If
@@ -784,10 +729,7 @@ Partial Public Module modBaseFunction
                         ' Without strMsg a missing code just returns "". With it the user is told,
                         ' focus returns to the field, and the field is emptied.
                         If Not strMsg = "" Then
-                            Dim strMsg1 As String = "入力された" & strMsg & "は該当データが存在しません。"
-                            Dim intMode1 As Integer = vbInformation
-                            Dim strTitle1 As String = My.Application.Info.Title
-                            G_fncMsgBox(strMsg1, intMode1, strTitle1)
+                            G_fncMsgBox("入力された" & strMsg & "は該当データが存在しません。", vbInformation, My.Application.Info.Title)
                             objCode.Focus()
                             objCode.Text = ""
                         End If
@@ -1491,10 +1433,7 @@ Partial Public Module modBaseFunction
                 ' The desktop's opener (xdg-open) opens the file with the program registered for its type.
                 System.Diagnostics.Process.Start("xdg-open", """" & mstrSaveFilePath & """")
             Else
-                Dim strMsg1 As String = "Excel出力に失敗しました。" & mstrSaveFilePath & "が存在しません。"
-                Dim intMode1 As Integer = vbExclamation
-                Dim strTitle1 As String = My.Application.Info.Title
-                G_fncMsgBox(strMsg1, intMode1, strTitle1)
+                G_fncMsgBox("Excel出力に失敗しました。" & mstrSaveFilePath & "が存在しません。", vbExclamation, My.Application.Info.Title)
             End If
 
             '出力元のファイルのパスをデータベースに格納する
@@ -1591,10 +1530,7 @@ Partial Public Module modBaseFunction
                     ' disposing it is up to the caller.
                     G_fncGetImageFile = System.Drawing.Image.FromFile(strFilePath)
                 Else
-                    Dim strMsg1 As String = strFilePath & "存在しません。"
-                    Dim intMode1 As Integer = vbExclamation
-                    Dim strTitle1 As String = My.Application.Info.Title
-                    G_fncMsgBox(strMsg1, intMode1, strTitle1)
+                    G_fncMsgBox(strFilePath & "存在しません。", vbExclamation, My.Application.Info.Title)
                 End If
             End If
 
@@ -1629,10 +1565,7 @@ Partial Public Module modBaseFunction
                 ' Redraw is on while the message shows and is restored afterwards, so the sheet is
                 ' painted behind the dialog.
                 eshSheet.Redraw = True
-                Dim strMsg1 As String = "該当データが" & intMaxCnt.ToString("#,##0") & "件を超えています。再度絞込み条件を追加してください。"
-                Dim intMode1 As Integer = vbExclamation
-                Dim strTitle1 As String = My.Application.Info.Title
-                G_fncMsgBox(strMsg1, intMode1, strTitle1)
+                G_fncMsgBox("該当データが" & intMaxCnt.ToString("#,##0") & "件を超えています。再度絞込み条件を追加してください。", vbExclamation, My.Application.Info.Title)
                 eshSheet.Redraw = mblnRedraw
             Else
                 eshSheet.DataSource = mdstGridData.Tables("List")
@@ -1653,10 +1586,7 @@ Partial Public Module modBaseFunction
                 ' With blnMsgOut False an empty result is silent.
                 If blnMsgOut AndAlso eshSheet.MaxRows = 0 Then
                     eshSheet.Redraw = True
-                    Dim strMsg1 As String = "該当データが存在しません。"
-                    Dim intMode1 As Integer = vbInformation
-                    Dim strTitle1 As String = My.Application.Info.Title
-                    G_fncMsgBox(strMsg1, intMode1, strTitle1)
+                    G_fncMsgBox("該当データが存在しません。", vbInformation, My.Application.Info.Title)
                     eshSheet.Redraw = mblnRedraw
                 End If
             End If
@@ -1683,10 +1613,7 @@ Partial Public Module modBaseFunction
             G_fncExcelOutput = False
 
             If eshList.MaxRows = 0 Then
-                Dim strMsg1 As String = "該当データが存在しません。"
-                Dim intMode1 As Integer = vbInformation
-                Dim strTitle1 As String = My.Application.Info.Title
-                G_fncMsgBox(strMsg1, intMode1, strTitle1)
+                G_fncMsgBox("該当データが存在しません。", vbInformation, My.Application.Info.Title)
             Else
                 ' The export result is not checked, so True is returned even when the user cancels
                 ' the save dialog.
