@@ -545,7 +545,7 @@ Partial Public Module modBaseFunction
                 If intUnit = 0 Then
                     lngCnt = lngQuantityValue
                 Else
-                    lngCnt = CLng(TORVAVIK.Common.Utility.UtilNumber.DecCeil(CType(lngQuantityValue / intUnit, Object)))
+                    lngCnt = CLng(TORVAVIK.Common.Utility.UtilNumber.DecCeil(lngQuantityValue / intUnit))
                 End If
 
                 ' With a formula, G_fncCalcFormula puts the unit count, not the raw quantity, in
@@ -1085,12 +1085,12 @@ Partial Public Module modBaseFunction
             G_fncSetCombo = False
             Dim mstrSql As New System.Text.StringBuilder
 
-            If Not icoCombo1 Is Nothing Then CType(icoCombo1, GrapeCity.Win.Input.Combo).Items.Clear()
-            If Not icoCombo2 Is Nothing Then CType(icoCombo2, GrapeCity.Win.Input.Combo).Items.Clear()
-            If Not icoCombo3 Is Nothing Then CType(icoCombo3, GrapeCity.Win.Input.Combo).Items.Clear()
-            If Not icoCombo4 Is Nothing Then CType(icoCombo4, GrapeCity.Win.Input.Combo).Items.Clear()
-            If Not icoCombo5 Is Nothing Then CType(icoCombo5, GrapeCity.Win.Input.Combo).Items.Clear()
-            If Not icoCombo6 Is Nothing Then CType(icoCombo6, GrapeCity.Win.Input.Combo).Items.Clear()
+            If Not icoCombo1 Is Nothing Then icoCombo1.Items.Clear()
+            If Not icoCombo2 Is Nothing Then icoCombo2.Items.Clear()
+            If Not icoCombo3 Is Nothing Then icoCombo3.Items.Clear()
+            If Not icoCombo4 Is Nothing Then icoCombo4.Items.Clear()
+            If Not icoCombo5 Is Nothing Then icoCombo5.Items.Clear()
+            If Not icoCombo6 Is Nothing Then icoCombo6.Items.Clear()
 
             ' The blank item goes in before any row, so it is always first, with value -1.
             If Not icoCombo1 Is Nothing AndAlso blnBlank1 Then icoCombo1.SetItem("", -1, "")
@@ -1708,10 +1708,10 @@ Partial Public Module modBaseFunction
                     ' day. Kinds 3 and 4 use a monthly period that closes on the settlement day.
                     If bytKindId <= 2 Then
 
-                        strSettleDt = datArgs.Year.ToString("0000") & "/" & intSettleM.ToString("00").ToString & "/" & intSettleD.ToString("00").ToString
+                        strSettleDt = datArgs.Year.ToString("0000") & "/" & intSettleM.ToString("00") & "/" & intSettleD.ToString("00")
                         If Not IsDate(strSettleDt) Then
 
-                            strSettleDt = UtilDate.ToDate(datArgs.Year.ToString("0000") & "/" & intSettleM.ToString("00").ToString & "/" & "01").AddMonths(1).AddDays(-1)
+                            strSettleDt = UtilDate.ToDate(datArgs.Year.ToString("0000") & "/" & intSettleM.ToString("00") & "/" & "01").AddMonths(1).AddDays(-1)
 
                         End If
                         ' A date after this year's closing day belongs to the period that closes
@@ -1729,10 +1729,10 @@ Partial Public Module modBaseFunction
 
                     Else
 
-                        strSettleDt = datArgs.Year.ToString("0000") & "/" & datArgs.Month.ToString("00").ToString & "/" & intSettleD.ToString("00").ToString
+                        strSettleDt = datArgs.Year.ToString("0000") & "/" & datArgs.Month.ToString("00") & "/" & intSettleD.ToString("00")
                         If Not IsDate(strSettleDt) Then
 
-                            strSettleDt = UtilDate.ToDate(datArgs.Year.ToString("0000") & "/" & datArgs.Month.ToString("00").ToString & "/" & "01").AddMonths(1).AddDays(-1)
+                            strSettleDt = UtilDate.ToDate(datArgs.Year.ToString("0000") & "/" & datArgs.Month.ToString("00") & "/" & "01").AddMonths(1).AddDays(-1)
                         End If
                         ' Example with settlement day 20: datArgs 2024/05/25 is past 2024/05/20,
                         ' so kind 4 gives 2024/06/20 and kind 3 gives 2024/05/21.
