@@ -157,14 +157,14 @@ Partial Public Module modBaseFunction
             ' BackColor, ForeColor, DisabledBackColor and DisabledForeColor, or the call fails at
             ' run time. A kind outside 0–4 changes nothing and still returns True.
             Select Case bytKind
-                Case 0      '参照
+                Case E_INPUTMAN.E_INPUTMAN_NOPROTECT      '参照
                     objArgs.Enabled = True
                     objArgs.ReadOnly = False
                     objArgs.BackColor = SystemColors.Window
                     objArgs.ForeColor = SystemColors.WindowText
                     objArgs.DisabledBackColor = SystemColors.Control
                     objArgs.DisabledForeColor = SystemColors.GrayText
-                Case 1      '挿入
+                Case E_INPUTMAN.E_INPUTMAN_MUST_INPUT      '挿入
                     objArgs.Enabled = True
                     objArgs.ReadOnly = False
                     ' G_fncNeedCheck and G_fncSheetNeedCheck test for objNeedColor to decide a
@@ -182,7 +182,7 @@ Partial Public Module modBaseFunction
                     ' Kind 2 keeps disabled text in WindowText so the value reads like normal
                     ' text, unlike kind 3.
                     objArgs.DisabledForeColor = SystemColors.WindowText
-                Case 3      '更新
+                Case E_INPUTMAN.E_INPUTMAN_DISABLED      '更新
                     objArgs.Enabled = False
                     objArgs.ReadOnly = False
                     objArgs.BackColor = SystemColors.Window
