@@ -18,7 +18,7 @@ Public Class frmSYS902
             ' Kept last so the form can still be closed.
             btnClose.Enabled = True
         Catch ex As Exception
-            Call G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, 16, My.Application.Info.Title)
+            Call G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
         End Try
     End Sub
 
@@ -26,7 +26,7 @@ Public Class frmSYS902
         Try
             Me.Close()
         Catch ex As Exception
-            Call G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, 16, My.Application.Info.Title)
+            Call G_fncMsgBox(Me.Text & "でエラーが発生しました。" & vbCrLf & "内容：" & ex.Message, MsgBoxStyle.Critical, My.Application.Info.Title)
         End Try
     End Sub
 

@@ -32,13 +32,13 @@ Public Class rptREG161
         Try
             '印刷条件に基づいてタイトルの設定
             Select Case P_stcNoStructure.bytMode1
-                Case 0
+                Case FORM_TYPE.PLACE_IN
                     strTitle1 = "保管場所コード："
                     strTitle2 = "保管場所名    ："
-                Case 1
+                Case FORM_TYPE.PLACE_OUT
                     strTitle1 = "使用場所コード："
                     strTitle2 = "使用場所名    ："
-                Case 2
+                Case FORM_TYPE.TRAN_EQ
                     strTitle1 = "備品管理番号  ："
                     strTitle2 = "備品名称      ："
                 Case Else
@@ -77,7 +77,7 @@ Public Class rptREG161
             '検索用マスターによってSQL文を変更
             Select Case P_stcNoStructure.bytMode1
                 ' Modes 0 and 1 read the same BMT072 table and differ only by KIND_ID.
-                Case 0
+                Case FORM_TYPE.PLACE_IN
                     '保管場所マスターの場合
                     strSearchSql = String.Format(strSql.ToString _
                                                 , "BMT072" _
@@ -85,7 +85,7 @@ Public Class rptREG161
                                                 , "PLACE_NM" _
                                                 , " AND BMT072.KIND_ID = 0 " _
                                                       )
-                Case 1
+                Case FORM_TYPE.PLACE_OUT
                     '使用場所マスターの場合
                     strSearchSql = String.Format(strSql.ToString _
                                                 , "BMT072" _
@@ -93,7 +93,7 @@ Public Class rptREG161
                                                 , "PLACE_NM" _
                                                 , " AND BMT072.KIND_ID = 1 " _
                                                       )
-                Case 2
+                Case FORM_TYPE.TRAN_EQ
                     '備品管理マスターの場合
                     strSearchSql = String.Format(strSql.ToString _
                                                 , "BDT162" _
