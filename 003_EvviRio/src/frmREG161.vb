@@ -489,7 +489,7 @@ Public Class frmREG161
             End If
 
             Using frmReport As New frmRPT000
-                frmReport.F_fncShow(Me, "バーコード出力（備品）", "", "", "", "", "", 2, 0, 0, 0, 0, strData)
+                frmReport.F_fncShow(Me, "バーコード出力（備品）", "", "", "", "", "", FORM_TYPE.TRAN_EQ, 0, 0, 0, 0, strData)
             End Using
 
         Catch ex As Exception

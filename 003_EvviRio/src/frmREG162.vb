@@ -26,9 +26,9 @@ Public Class frmREG162
             G_fncClearControl(Me)
 
             '備品管理番号設定
-            G_fncSetInputManConfig(iedEqStkNo, 1)
+            G_fncSetInputManConfig(iedEqStkNo, E_INPUTMAN.E_INPUTMAN_MUST_INPUT)
             '場所コード設定
-            G_fncSetInputManConfig(iedPlaceCd, 1)
+            G_fncSetInputManConfig(iedPlaceCd, E_INPUTMAN.E_INPUTMAN_MUST_INPUT)
 
             'シート設定
             P_fncSheetFormat(eshList)
