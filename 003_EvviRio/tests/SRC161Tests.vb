@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports NPOI.HSSF.UserModel
 
-''' <summary>Job 8: 備品管理 (frmSRC161), with the items of REG162Tests.AddItems.</summary>
+''' <summary>備品管理 (frmSRC161), with the items of REG162Tests.AddItems.</summary>
 Public Class SRC161Tests
 
     Private Shared Function Column(ByVal eshSheet As TORVAVIK.Win.Controls.SheetEx, ByVal intCol As Integer) As String()
