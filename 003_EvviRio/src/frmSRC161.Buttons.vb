@@ -10,14 +10,12 @@ Partial Public Class frmSRC161
     Friend Sub btnReg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnReg.Click
 
         Try
-            Dim strStatus As String
             Dim intStatus As Integer = 0
             Dim strEqNo As String
             Dim strPlanNo As String
 
             '-ステータスバークリア
-            strStatus = ""
-            Call G_fncSetStatusLabel(strStatus)
+            Call G_fncSetStatusLabel("")
 
             'eshListのソートを解除する
             eshList.ClearSortString()

@@ -317,11 +317,7 @@ Partial Public Class frmSRC161
             ' edits and cancels the sort.
             If P_blnChangeFlg = True Then
 
-                Dim strMsg As String = "保存されていません。よろしいですか？"
-                Dim intIcon As Integer = MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2
-                Dim strTitle As String = My.Application.Info.Title
-
-                If G_fncMsgBox(strMsg, intIcon, strTitle) <> MsgBoxResult.Yes Then
+                If G_fncMsgBox("保存されていません。よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, My.Application.Info.Title) <> MsgBoxResult.Yes Then
                     Return
                 End If
             End If

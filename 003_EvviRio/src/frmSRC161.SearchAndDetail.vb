@@ -106,11 +106,9 @@ Partial Public Class frmSRC161
 
         Try
             If P_blnChangeFlg = True Then
-                Dim strMess As String = "保存されていません。よろしいですか？"
-
                 ' No is the default button. Any answer but Yes leaves the current item and the
                 ' change flag as they are.
-                If G_fncMsgBox(strMess, MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, My.Application.Info.Title) <> MsgBoxResult.Yes Then Return
+                If G_fncMsgBox("保存されていません。よろしいですか？", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, My.Application.Info.Title) <> MsgBoxResult.Yes Then Return
             End If
 
             ' The flag is cleared only after the user has agreed to drop unsaved edits.
