@@ -10,9 +10,9 @@ Partial Public Class frmSRC161
     Friend Sub btnReg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnReg.Click
 
         Try
-            Dim intStatus As Integer = 0
+            Dim intKindId As Integer = 0
             Dim strEqNo As String
-            Dim strPlanNo As String
+            Dim strEqClassCd As String
 
             '-ステータスバークリア
             Call G_fncSetStatusLabel("")
@@ -47,10 +47,10 @@ Partial Public Class frmSRC161
             End If
             '在庫かチェック
             If F_fncGetEqStatus(strEqNo) = EQ_STATUS.STOCK Then
-                intStatus = 1
+                intKindId = 1
             End If
             '場所の存在チェック
-            If frmREG160.F_fncPlaceExists(intStatus, lblPlaceNm.Tag.ToString()) = False Then
+            If frmREG160.F_fncPlaceExists(intKindId, lblPlaceNm.Tag.ToString()) = False Then
                 G_fncMsgBox(btnPlaceCd.Text & "が誤っています。", MsgBoxStyle.Exclamation, My.Application.Info.Title)
                 Call P_fncSetTab(btnTabInOut)
                 btnPlaceCd.Focus()
@@ -110,13 +110,13 @@ Partial Public Class frmSRC161
             '変更フラグOFF
             P_blnChangeFlg = False
 
-            ' The plan number is read while the saved row is still active. It is used after the
+            ' The class code is read while the saved row is still active. It is used after the
             ' tab and tree are redisplayed to select the matching node again.
-            strPlanNo = eshList(5, eshList.ActivePosition.Row).Text
+            strEqClassCd = eshList(5, eshList.ActivePosition.Row).Text
 
             Call P_fncSetTabList(btnTabClass)
             Call P_fncDispTree(treList, EQ_CATEGORY.EQ_CLASS)
-            Call P_fncSelectedNode(treList.Nodes, strPlanNo)
+            Call P_fncSelectedNode(treList.Nodes, strEqClassCd)
 
             For i As Integer = 0 To eshList.MaxRows - 1
                 If eshList(0, i).Text.CompareTo(strEqNo) = 0 Then

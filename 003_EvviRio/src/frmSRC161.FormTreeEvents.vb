@@ -171,7 +171,7 @@ Partial Public Class frmSRC161
                 ' クエリフィルター生成
                 ' クラス別分類の場合
                 If P_fncGetButtonFocus() = EQ_CATEGORY.EQ_CLASS Then
-                    ' The node tag goes through ToSql with LikeForward; the column matched depends
+                    ' The node tag goes through ToSql with Front; the column matched depends
                     ' on which tab button has focus.
                     _strSelValCdSql = "EQ_CLASS_CD LIKE " & UtilString.ToSql(_strSelValCdNow, SqlStringMember.Front)
                 Else
