@@ -22,7 +22,7 @@ Partial Public Class frmSRC161
 
             ' Column 0 of the active row holds the equipment number. This one value drives the
             ' status check, the insert and the reselection after saving.
-            strEqNo = eshList(0, eshList.ActivePosition.Row).Text
+            strEqNo = eshList(LIST_COL_NO.EQ_STK_NO, eshList.ActivePosition.Row).Text
 
             '*入力エラーチェック
             If G_fncNeedCheck(idaIoStaffCd, btnIoStaffCd.Text, True, Nothing, grpTabDetail, False, False) = False Then
@@ -69,7 +69,7 @@ Partial Public Class frmSRC161
             If eshHistory.MaxRows > 0 Then
                 Dim dtmDate As New Date
                 Dim dtmInOutDt As New Date
-                dtmDate = UtilDate.ToDate(eshHistory(1, 0).Value)
+                dtmDate = UtilDate.ToDate(eshHistory(LIST_HISTORY.PLATE_IO_DT, 0).Value)
                 dtmInOutDt = UtilDate.ToDate(idaPlateIoDt.Value)
                 If dtmInOutDt.Date.CompareTo(dtmDate.Date) < 0 Then
                     G_fncMsgBox(lblPlateIoDt.Text & "の日付が正しくありません。", MsgBoxStyle.Exclamation, My.Application.Info.Title)
@@ -112,19 +112,19 @@ Partial Public Class frmSRC161
 
             ' The class code is read while the saved row is still active. It is used after the
             ' tab and tree are redisplayed to select the matching node again.
-            strEqClassCd = eshList(5, eshList.ActivePosition.Row).Text
+            strEqClassCd = eshList(LIST_COL_NO.EQ_CLASS_CD, eshList.ActivePosition.Row).Text
 
             Call P_fncSetTabList(btnTabClass)
             Call P_fncDispTree(treList, EQ_CATEGORY.EQ_CLASS)
             Call P_fncSelectedNode(treList.Nodes, strEqClassCd)
 
             For i As Integer = 0 To eshList.MaxRows - 1
-                If eshList(0, i).Text.CompareTo(strEqNo) = 0 Then
+                If eshList(LIST_COL_NO.EQ_STK_NO, i).Text.CompareTo(strEqNo) = 0 Then
                     ' Moving to another cell first makes the next move a real change of position,
                     ' so eshList_LeaveCell runs for row i and reloads its details. The loop does
                     ' not stop at a match, so if the number appeared twice the last row would win.
-                    eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(2, 0)
-                    eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(0, i)
+                    eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(LIST_COL_NO.EQUIPMENT_NM, 0)
+                    eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(LIST_COL_NO.EQ_STK_NO, i)
                 End If
             Next
 
@@ -159,9 +159,9 @@ Partial Public Class frmSRC161
             End If
 
             '移動先の詳細表示を行う
-            Call P_fncDispDetailMain(eshList(0, intRow).Text)
-            Call P_fncDispDetailIo(eshList(0, intRow).Text)
-            Call P_fncDispDetailHistory(eshHistory, eshList(0, intRow).Text)
+            Call P_fncDispDetailMain(eshList(LIST_COL_NO.EQ_STK_NO, intRow).Text)
+            Call P_fncDispDetailIo(eshList(LIST_COL_NO.EQ_STK_NO, intRow).Text)
+            Call P_fncDispDetailHistory(eshHistory, eshList(LIST_COL_NO.EQ_STK_NO, intRow).Text)
 
 
             '変更フラグOFF

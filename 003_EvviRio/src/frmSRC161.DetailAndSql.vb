@@ -160,9 +160,9 @@ Partial Public Class frmSRC161
                 If eshSheet.MaxRows > 0 Then
                     ' Column indices follow the SELECT order: 7 is UPDT_DT and 8 is UPDT_USER.
                     ' Reordering the SELECT breaks these lookups.
-                    Me.lblUpdtUserNm.Text = G_fncGetMasterName(MASTER_NO.USER, eshSheet(8, 0).Text)
-                    If Not eshSheet(7, 0).Value Is Nothing Then
-                        Me.lblUpdtDt.Text = UtilDate.ToString(eshSheet(7, 0).Value, 0)
+                    Me.lblUpdtUserNm.Text = G_fncGetMasterName(MASTER_NO.USER, eshSheet(LIST_HISTORY.UPDT_USER, 0).Text)
+                    If Not eshSheet(LIST_HISTORY.UPDT_DT, 0).Value Is Nothing Then
+                        Me.lblUpdtDt.Text = UtilDate.ToString(eshSheet(LIST_HISTORY.UPDT_DT, 0).Value, 0)
                     End If
                 End If
                 ' Ver1.03 ADD END

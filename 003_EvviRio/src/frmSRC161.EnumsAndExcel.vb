@@ -441,19 +441,19 @@ Partial Public Class frmSRC161
             Next
             eshSheet.ColumnHeaders.Font = New Font("ＭＳ ゴシック", 9)
 
-            eshSheet.SetColumn(0, "備品管理番号", 82)
-            eshSheet.SetColumn(1, "備品名称", 200)
-            eshSheet.SetColumn(2, "型番", 100)
-            eshSheet.SetColumn(3, "備品区分", 70)
-            eshSheet.SetColumn(4, "備品管理者ｺｰﾄﾞ", 80)
-            eshSheet.SetColumn(5, "備品管理者名", 80)
-            eshSheet.SetColumn(6, "備考", 100)
-            eshSheet.SetColumn(7, "管理状況", 70)
+            eshSheet.SetColumn(LIST_SRC_COL.EQ_STK_NO, "備品管理番号", 82)
+            eshSheet.SetColumn(LIST_SRC_COL.EQUIPMENT_NM, "備品名称", 200)
+            eshSheet.SetColumn(LIST_SRC_COL.MODEL_NO, "型番", 100)
+            eshSheet.SetColumn(LIST_SRC_COL.EQUIPMENT_ID_NM, "備品区分", 70)
+            eshSheet.SetColumn(LIST_SRC_COL.STAFF_CD, "備品管理者ｺｰﾄﾞ", 80)
+            eshSheet.SetColumn(LIST_SRC_COL.STAFF_NM, "備品管理者名", 80)
+            eshSheet.SetColumn(LIST_SRC_COL.DETAIL_MEMO, "備考", 100)
+            eshSheet.SetColumn(LIST_SRC_COL.STATUS_NM, "管理状況", 70)
 
             ' Zero-width columns keep the place code and status on each row for lookups without
             ' showing them.
-            eshSheet.SetColumn(8, LIST_SRC_COL.STK_PLACE_CD.ToString, 0, NotShowColor, NotShowColor, True)
-            eshSheet.SetColumn(9, LIST_SRC_COL.STATUS.ToString, 0, NotShowColor, NotShowColor, True)
+            eshSheet.SetColumn(LIST_SRC_COL.STK_PLACE_CD, LIST_SRC_COL.STK_PLACE_CD.ToString, 0, NotShowColor, NotShowColor, True)
+            eshSheet.SetColumn(LIST_SRC_COL.STATUS, LIST_SRC_COL.STATUS.ToString, 0, NotShowColor, NotShowColor, True)
 
             Return True
         Catch ex As Exception

@@ -191,11 +191,11 @@ Partial Public Class frmSRC161
             ' =====DEBUG(2012.08.30) 予備品数量 Startlist
             'Listの1つ目の列幅が少ないので、一覧作成後にサイズ合わせする
 
-            If Me.eshList.Columns(2).MaxContentWidth > 160 Then
+            If Me.eshList.Columns(LIST_COL_NO.EQUIPMENT_NM).MaxContentWidth > 160 Then
                 ' Column 2 is only ever widened, never narrowed. For example, content 210 wide
                 ' sets the width to 210, while content 120 wide leaves the designed width as it
                 ' is.
-                Me.eshList.Columns(2).Width = Me.eshList.Columns(2).MaxContentWidth
+                Me.eshList.Columns(LIST_COL_NO.EQUIPMENT_NM).Width = Me.eshList.Columns(LIST_COL_NO.EQUIPMENT_NM).MaxContentWidth
             End If
 
             ' =====DEBUG(2012.08.30) 予備品数量 Endlist
@@ -208,8 +208,8 @@ Partial Public Class frmSRC161
                 ' The active cell is moved to column 2 first, so the move to the first cell that
                 ' follows is always a real change of position, even when that cell was already
                 ' active.
-                Me.eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(2, 0)
-                Me.eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(0, 0)
+                Me.eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(LIST_COL_NO.EQUIPMENT_NM, 0)
+                Me.eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(LIST_COL_NO.EQ_STK_NO, 0)
             End If
 
             '一覧データが０件の場合
@@ -267,7 +267,7 @@ Partial Public Class frmSRC161
             End If
             '選択されている設備IDを一度保持
             If Me.eshList.MaxRows > 0 Then
-                _strEquipmentId = Me.eshList.Item(0, Me.eshList.ActivePosition.Row).Text
+                _strEquipmentId = Me.eshList.Item(LIST_COL_NO.EQ_STK_NO, Me.eshList.ActivePosition.Row).Text
             End If
             ' The flag is cleared before the tree is rebuilt and the old node reselected, so the
             ' BeforeSelect raised by that reselection does not ask a second time.
@@ -284,16 +284,16 @@ Partial Public Class frmSRC161
             '該当した行をアクティブ行に設定する.
             For _i As Integer = 0 To Me.eshList.MaxRows - 1
                 '設備番号が等しくない場合
-                If 0 <> Me.eshList.Item(0, _i).Text.CompareTo(_strEquipmentId) Then
+                If 0 <> Me.eshList.Item(LIST_COL_NO.EQ_STK_NO, _i).Text.CompareTo(_strEquipmentId) Then
                     Continue For
                 End If
                 '先頭行をアクティブ行に設定する
-                Me.eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(2, 0)
+                Me.eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(LIST_COL_NO.EQUIPMENT_NM, 0)
                 ' Same two-step move as in the node change: the detour through column 2 of row 0
                 ' makes the move to the matched row a change of position every time. The loop does
                 ' not stop at a match, so with duplicate IDs the last matching row stays active.
                 ' With no match, the position stays as the reload left it.
-                Me.eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(0, _i)
+                Me.eshList.ActivePosition = New GrapeCity.Win.ElTabelle.Position(LIST_COL_NO.EQ_STK_NO, _i)
             Next
 
             '変更フラグをクリアする

@@ -117,7 +117,7 @@ Partial Public Class frmSRC161
             '----------------------------------------------------------------------
             '管理区分に沿ってタブを切り替える
             '----------------------------------------------------------------------
-            If ToInt(eshSrcList(9, intRow).Text) = 3 Then
+            If ToInt(eshSrcList(LIST_SRC_COL.STATUS, intRow).Text) = EQ_STATUS.OUT Then
                 enmCategory = EQ_CATEGORY.USE
                 ' The tab button's click handler runs before the tree and list lookups below.
                 btnTabUse.PerformClick()
@@ -129,7 +129,7 @@ Partial Public Class frmSRC161
             '----------------------------------------------------------------------
             '分類にフォーカスを移す
             '----------------------------------------------------------------------
-            Dim strCat As String = eshSrcList(8, intRow).Text
+            Dim strCat As String = eshSrcList(LIST_SRC_COL.STK_PLACE_CD, intRow).Text
 
             ' strCat is column 8 of the search result, BDT161.STK_PLACE_CD. The tree node is
             ' looked up by that code.
@@ -138,7 +138,7 @@ Partial Public Class frmSRC161
             '----------------------------------------------------------------------
             'リストにフォーカスを移す
             '----------------------------------------------------------------------
-            Dim strEqStockNo As String = eshSrcList(LIST_COL_NO.EQ_STK_NO, intRow).Text
+            Dim strEqStockNo As String = eshSrcList(LIST_SRC_COL.EQ_STK_NO, intRow).Text
             Dim intRowSpread As Integer
 
             eshList.Redraw = False
@@ -210,7 +210,7 @@ Partial Public Class frmSRC161
     Private Function P_fncSheetFormatHistory(ByRef eshSheet As TORVAVIK.Win.Controls.SheetEx) As Boolean
         Try
             'シートの書式設定
-            eshSheet.MaxColumns = 9
+            eshSheet.MaxColumns = LIST_HISTORY.MAX_COL
             eshSheet.MaxRows = 0
             eshSheet.Font = New Font("ＭＳ ゴシック", 9)
             eshSheet.ForeColor = Color.Black
