@@ -375,7 +375,7 @@ Partial Public Class frmSRC161
             Using psForm As New frmLST000()
                 '**パラメータ設定
                 With psForm
-                    Dim lst000_Ret As frmLST000.Lst000_Return = .F_fncShow(1, "", "", "", False)
+                    Dim lst000_Ret As frmLST000.Lst000_Return = .F_fncShow(MASTER_NO.USER, "", "", "", False)
 
                     If lst000_Ret.blnReturn Then
                         idaIoStaffCd.Text = lst000_Ret.strCode
@@ -422,7 +422,7 @@ Partial Public Class frmSRC161
                 '**パラメータ設定
                 With psForm
                     .F_fncShow(icoOutPurp.Tag, lblOutPurp.Text, icoOutPurp.MaxLength)
-                    G_fncSetCombo(15, icoOutPurp, icoOutPurp.Tag, 1, False, _
+                    G_fncSetCombo(BMT015_CLASS_KIND.BMT015, icoOutPurp, icoOutPurp.Tag, 1, False, _
                                   Nothing, "", 1, True, _
                                   Nothing, "", 1, True, _
                                   Nothing, "", 1, True, _

@@ -46,8 +46,8 @@ Partial Public Class frmSRC161
             Call P_fncSheetFormatSerch(Me.eshSrcList)
 
             'コンボ設定
-            G_fncSetCombo(15, Me.icoOutPurp, Me.icoOutPurp.Tag, 1, False)
-            G_fncSetCombo(4, Me.icoSrcEquipmentId, Me.icoSrcEquipmentId.Tag, 1, True)
+            G_fncSetCombo(BMT015_CLASS_KIND.BMT015, Me.icoOutPurp, Me.icoOutPurp.Tag, 1, False)
+            G_fncSetCombo(BMT015_CLASS_KIND.SAT004, Me.icoSrcEquipmentId, Me.icoSrcEquipmentId.Tag, 1, True)
 
             'テキスト型設定
             G_fncSetInputManConfig(Me.iedEquipmentNm, 2)
