@@ -217,7 +217,7 @@ Public Class frmREG161
                     ' on save.
                     If G_stcUserInfo.bytISJcalType = EvviRio.modBaseConstant.ISJCAL_TYPE.Trial Then Exit Sub
                     Using objLST000 As New frmLST000
-                        Dim CodeNameReturn = objLST000.F_fncShow(1, "", "", "", False)
+                        Dim CodeNameReturn = objLST000.F_fncShow(MASTER_NO.USER, "", "", "", False)
                         If CodeNameReturn.blnReturn = True Then
                             eshList(LIST_COL_NO.STAFF_CD, intRowNo).Text = CodeNameReturn.strCode
                             eshList(LIST_COL_NO.STAFF_NM, intRowNo).Text = CodeNameReturn.strName
@@ -228,7 +228,7 @@ Public Class frmREG161
                      LIST_COL_NO.DISPOSER_NM
                     If G_stcUserInfo.bytISJcalType = EvviRio.modBaseConstant.ISJCAL_TYPE.Trial Then Exit Sub
                     Using objLST000 As New frmLST000
-                        Dim CodeNameReturn = objLST000.F_fncShow(1, "", "", "", False)
+                        Dim CodeNameReturn = objLST000.F_fncShow(MASTER_NO.USER, "", "", "", False)
                         If CodeNameReturn.blnReturn = True Then
                             eshList(LIST_COL_NO.DISPOSER_CD, intRowNo).Text = CodeNameReturn.strCode
                             eshList(LIST_COL_NO.DISPOSER_NM, intRowNo).Text = CodeNameReturn.strName
