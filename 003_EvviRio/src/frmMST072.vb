@@ -761,8 +761,6 @@ Public Class frmMST072
         Dim intDelRowCnt As Integer
         Dim lstDelCode As StringBuilder
         Dim rngTmp As Range
-        Dim intRow_Cnt As Integer
-        Dim intCol_Cnt As Integer
 
 
         Try
