@@ -758,8 +758,8 @@ Public Class frmMST072
         Dim rngBlocks() As Range
         Dim lstRowCode As List(Of String)
         Dim intCnt As Integer
-        Dim intDelRowCnt As Integer
-        Dim lstDelCode As StringBuilder
+        Dim intCol As Integer
+        Dim sblRowCode As StringBuilder
         Dim rngTmp As Range
 
 
@@ -774,7 +774,7 @@ Public Class frmMST072
             '選択範囲を取得
             rngBlocks = eshList.GetBlocks(BlocksType.Data)
             lstRowCode = New List(Of String)
-            lstDelCode = New StringBuilder
+            sblRowCode = New StringBuilder
 
             If rngBlocks Is Nothing OrElse rngBlocks.Length = 0 Then
                 For intCnt = 0 To eshList.MaxRows - 1
@@ -785,15 +785,15 @@ Public Class frmMST072
 
                     ' Each barcode value is the filled level codes joined, the same form as
                     ' PLACE_CD: 001 and 002 give "001002".
-                    lstDelCode.Remove(0, lstDelCode.Length)
-                    For intDelRowCnt = 0 To 9 Step 2
-                        If Me.eshList.Item(intDelRowCnt, intCnt).Text.CompareTo(String.Empty) = 0 Then
+                    sblRowCode.Remove(0, sblRowCode.Length)
+                    For intCol = 0 To 9 Step 2
+                        If Me.eshList.Item(intCol, intCnt).Text.CompareTo(String.Empty) = 0 Then
                             Continue For
                         End If
-                        lstDelCode.Append(Me.eshList.Item(intDelRowCnt, intCnt).Text)
-                    Next intDelRowCnt
+                        sblRowCode.Append(Me.eshList.Item(intCol, intCnt).Text)
+                    Next intCol
                     '代入
-                    lstRowCode.Add(lstDelCode.ToString)
+                    lstRowCode.Add(sblRowCode.ToString)
                 Next intCnt
             Else
                 For Each rngTmp In rngBlocks
@@ -803,15 +803,15 @@ Public Class frmMST072
                         If Me.eshList.Item(LIST_COL_NO.PLACE1_CD, intCnt).Text.CompareTo(String.Empty) = 0 OrElse _
                                 Me.eshList.Item(LIST_COL_NO.PLACE1_NM, intCnt).Text.CompareTo(String.Empty) = 0 Then
                         Else
-                            lstDelCode.Remove(0, lstDelCode.Length)
-                            For intDelRowCnt = 0 To 9 Step 2 '5列分
-                                If Me.eshList.Item(intDelRowCnt, intCnt).Text.CompareTo(String.Empty) = 0 Then
+                            sblRowCode.Remove(0, sblRowCode.Length)
+                            For intCol = 0 To 9 Step 2 '5列分
+                                If Me.eshList.Item(intCol, intCnt).Text.CompareTo(String.Empty) = 0 Then
                                     Continue For
                                 End If
-                                lstDelCode.Append(Me.eshList.Item(intDelRowCnt, intCnt).Text)
-                            Next intDelRowCnt
+                                sblRowCode.Append(Me.eshList.Item(intCol, intCnt).Text)
+                            Next intCol
                             '代入
-                            lstRowCode.Add(lstDelCode.ToString)
+                            lstRowCode.Add(sblRowCode.ToString)
                         End If
 
                     Next intCnt
