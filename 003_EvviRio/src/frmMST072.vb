@@ -1201,7 +1201,7 @@ Public Class frmMST072
         ' Returns the given column for every BMT072 row of kind 1 when the form is PLACE_IN, and
         ' of kind 0 otherwise. strFildNm is placed in the SQL as a column name, so it must be one.
         ' The only caller passes PLACE1_CD.
-        Dim lngKindID As Integer
+        Dim intKindID As Integer
         Dim lstMst As New List(Of String)
         Dim sql As StringBuilder
         Dim drRow As System.Data.Common.DbDataReader
@@ -1209,9 +1209,9 @@ Public Class frmMST072
         Try
             '種類ＩＤ設定
             If Me.P_enmFormType = FORM_TYPE.PLACE_IN Then
-                lngKindID = 1
+                intKindID = FORM_TYPE.PLACE_OUT
             Else
-                lngKindID = 0
+                intKindID = FORM_TYPE.PLACE_IN
             End If
 
             sql = New StringBuilder
@@ -1219,7 +1219,7 @@ Public Class frmMST072
             sql.Append(Chr(13) & Chr(10)).Append("SELECT")
             sql.Append(Chr(13) & Chr(10)).Append("      ").Append(strFildNm).Append(" AS CODE_VALUE")
             sql.Append(Chr(13) & Chr(10)).Append("FROM BMT072")
-            sql.Append(Chr(13) & Chr(10)).Append("WHERE KIND_ID = ").Append(lngKindID)
+            sql.Append(Chr(13) & Chr(10)).Append("WHERE KIND_ID = ").Append(intKindID)
 
             drRow = G_objDbClient.ExecuteReader(sql.ToString)
 
