@@ -303,7 +303,7 @@ Public Class frmMST072
     Private Sub eshList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles eshList.KeyDown
 
         Dim intRow As Integer = DirectCast(sender, TORVAVIK.Win.Controls.SheetEx).ActivePosition.Row
-        Dim intRowCnt As Integer = DirectCast(sender, TORVAVIK.Win.Controls.SheetEx).MaxRows - 1
+        Dim intRowMax As Integer = DirectCast(sender, TORVAVIK.Win.Controls.SheetEx).MaxRows - 1
         Dim rg As Range
         Dim aryRng() As Range
 
@@ -313,10 +313,8 @@ Public Class frmMST072
                 If DirectCast(sender, TORVAVIK.Win.Controls.SheetEx).EditType <> EditType.None Then
                     Exit Sub
                 End If
-                Dim intCurrentRow As Integer = intRow
-                Dim intRowMax As Integer = intRowCnt
                 '入力続行行の場合行追加
-                If intCurrentRow = intRowMax Then
+                If intRow = intRowMax Then
                     If eshList.EditState Then
                         Exit Sub
                     End If
