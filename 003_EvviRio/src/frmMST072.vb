@@ -520,7 +520,7 @@ Public Class frmMST072
 
                 '同一行にデータが複数存在するかチェック
                 For i_col = intCheckNO To lstTemp.Count - 1
-                    If Not lstTemp(i_col).ToString.CompareTo(String.Empty) = 0 Then
+                    If Not lstTemp(i_col).CompareTo(String.Empty) = 0 Then
                         Me.eshList.Redraw = True
                         strMsg = Me.eshList.ColumnHeaders((i_col - 1) * 2, 0).Value & "を入力してください。"
                         G_fncMsgBox(strMsg, MsgBoxStyle.Exclamation, My.Application.Info.Title)
