@@ -461,42 +461,42 @@ Public Class frmMST072
             Next i_row
 
             '単独チェック
-            For i_col = 0 To eshList.MaxRows - 1
-                ' In this loop i_col walks the rows and j_col walks the code columns 0, 2, 4, 6
+            For i_row = 0 To eshList.MaxRows - 1
+                ' In this loop i_row walks the rows and j_col walks the code columns 0, 2, 4, 6
                 ' and 8. Each level needs its code and name together, and the code must be 3
                 ' characters.
                 For j_col = 0 To 9 Step 2
-                    If eshList.Item(j_col, i_col).Text.CompareTo(String.Empty) = 0 AndAlso _
-                           Not eshList.Item(j_col + 1, i_col).Text.CompareTo(String.Empty) = 0 Then
+                    If eshList.Item(j_col, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
+                           Not eshList.Item(j_col + 1, i_row).Text.CompareTo(String.Empty) = 0 Then
                         Me.eshList.Redraw = True
                         strMsg = Me.eshList.ColumnHeaders(j_col, 0).Value & "を入力してください。"
                         G_fncMsgBox(strMsg, MsgBoxStyle.Exclamation, My.Application.Info.Title)
-                        posCursor = New Position(j_col, i_col)
+                        posCursor = New Position(j_col, i_row)
                         Me.eshList.ActivePosition = posCursor
                         Me.eshList.Focus()
                         Exit Sub
-                    ElseIf Not eshList.Item(j_col, i_col).Text.CompareTo(String.Empty) = 0 AndAlso _
-                               eshList.Item(j_col + 1, i_col).Text.CompareTo(String.Empty) = 0 Then
+                    ElseIf Not eshList.Item(j_col, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
+                               eshList.Item(j_col + 1, i_row).Text.CompareTo(String.Empty) = 0 Then
                         Me.eshList.Redraw = True
                         strMsg = Me.eshList.ColumnHeaders(j_col + 1, 0).Value & "を入力してください。"
                         G_fncMsgBox(strMsg, MsgBoxStyle.Exclamation, My.Application.Info.Title)
-                        posCursor = New Position(j_col + 1, i_col)
+                        posCursor = New Position(j_col + 1, i_row)
                         Me.eshList.ActivePosition = posCursor
                         Me.eshList.Focus()
                         Exit Sub
                     End If
-                    If Not eshList.Item(j_col, i_col).Text.CompareTo(String.Empty) = 0 AndAlso _
-                       Not UtilNumber.ToInt(eshList.Item(j_col, i_col).Text.Length) = 3 Then
+                    If Not eshList.Item(j_col, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
+                       Not UtilNumber.ToInt(eshList.Item(j_col, i_row).Text.Length) = 3 Then
                         Me.eshList.Redraw = True
                         strMsg = Me.eshList.ColumnHeaders(j_col, 0).Value & "が誤っています。"
                         G_fncMsgBox(strMsg, MsgBoxStyle.Exclamation, My.Application.Info.Title)
-                        posCursor = New Position(j_col, i_col)
+                        posCursor = New Position(j_col, i_row)
                         Me.eshList.ActivePosition = posCursor
                         Me.eshList.Focus()
                         Exit Sub
                     End If
                 Next j_col
-            Next i_col
+            Next i_row
 
             '行重複チェック(明細)
             lstTemp = New List(Of String) '初期化
