@@ -431,9 +431,9 @@ Public Class frmMST072
                 ElseIf eshList.Item(LIST_COL_NO.PLACE1_CD, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
                        Not eshList.Item(LIST_COL_NO.PLACE1_NM, i_row).Text.CompareTo(String.Empty) = 0 Then
                     Me.eshList.Redraw = True
-                    strMsg = Me.eshList.ColumnHeaders(0, 0).Value & "を入力してください。"
+                    strMsg = Me.eshList.ColumnHeaders(LIST_COL_NO.PLACE1_CD, 0).Value & "を入力してください。"
                     G_fncMsgBox(strMsg, MsgBoxStyle.Exclamation, My.Application.Info.Title)
-                    posCursor = New Position(0, i_row)
+                    posCursor = New Position(LIST_COL_NO.PLACE1_CD, i_row)
                     Me.eshList.ActivePosition = posCursor
                     Me.eshList.Focus()
                     Exit Sub
@@ -451,9 +451,9 @@ Public Class frmMST072
                 ' refused here, not padded.
                 If Not UtilNumber.ToInt(eshList.Item(LIST_COL_NO.PLACE1_CD, i_row).Text.Length) = 3 Then
                     Me.eshList.Redraw = True
-                    strMsg = Me.eshList.ColumnHeaders(0, 0).Value & "が誤っています。"
+                    strMsg = Me.eshList.ColumnHeaders(LIST_COL_NO.PLACE1_CD, 0).Value & "が誤っています。"
                     G_fncMsgBox(strMsg, MsgBoxStyle.Exclamation, My.Application.Info.Title)
-                    posCursor = New Position(0, i_row)
+                    posCursor = New Position(LIST_COL_NO.PLACE1_CD, i_row)
                     Me.eshList.ActivePosition = posCursor
                     Me.eshList.Focus()
                     Exit Sub
@@ -537,24 +537,24 @@ Public Class frmMST072
                 ' Tags are rebuilt for every row with data first. The comparison below calls
                 ' Tag.ToString, which would throw on a Nothing tag, for example one cleared by the
                 ' Delete key.
-                If eshList.Item(0, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
-                   eshList.Item(1, i_row).Text.CompareTo(String.Empty) = 0 Then
+                If eshList.Item(LIST_COL_NO.PLACE1_CD, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
+                   eshList.Item(LIST_COL_NO.PLACE1_NM, i_row).Text.CompareTo(String.Empty) = 0 Then
                     Continue For
                 Else
                     Call P_fncCodeToTag(eshList, i_row)
                 End If
             Next
             For i_row = 0 To eshList.MaxRows - 1
-                If eshList.Item(0, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
-                   eshList.Item(1, i_row).Text.CompareTo(String.Empty) = 0 Then
+                If eshList.Item(LIST_COL_NO.PLACE1_CD, i_row).Text.CompareTo(String.Empty) = 0 AndAlso _
+                   eshList.Item(LIST_COL_NO.PLACE1_NM, i_row).Text.CompareTo(String.Empty) = 0 Then
                     Continue For
                 Else
                     ' For any two data rows, a level with the same path tag must carry the same
                     ' name, so one code path has one name. j_row starts at i_row, so a row is also
                     ' compared with itself, which never fails.
                     For j_row = i_row To eshList.MaxRows - 1
-                        If eshList.Item(0, j_row).Text.CompareTo(String.Empty) = 0 AndAlso _
-                           eshList.Item(1, j_row).Text.CompareTo(String.Empty) = 0 Then
+                        If eshList.Item(LIST_COL_NO.PLACE1_CD, j_row).Text.CompareTo(String.Empty) = 0 AndAlso _
+                           eshList.Item(LIST_COL_NO.PLACE1_NM, j_row).Text.CompareTo(String.Empty) = 0 Then
                             Continue For
                         Else
                             For cnt As Integer = 0 To 9 Step 2
@@ -897,10 +897,10 @@ Public Class frmMST072
             eshList.SetTextEditor(LIST_COL_NO.MEMO, 100, System.Windows.Forms.ImeMode.Hiragana, False)
 
             '必須列背景色設定
-            eshSheet.Columns(0).BackColor = G_stcUserInfo.objSheetNeedColor
-            eshSheet.Columns(0).DisabledBackColor = G_stcUserInfo.objSheetNeedColor
-            eshSheet.Columns(1).BackColor = G_stcUserInfo.objSheetNeedColor
-            eshSheet.Columns(1).DisabledBackColor = G_stcUserInfo.objSheetNeedColor
+            eshSheet.Columns(LIST_COL_NO.PLACE1_CD).BackColor = G_stcUserInfo.objSheetNeedColor
+            eshSheet.Columns(LIST_COL_NO.PLACE1_CD).DisabledBackColor = G_stcUserInfo.objSheetNeedColor
+            eshSheet.Columns(LIST_COL_NO.PLACE1_NM).BackColor = G_stcUserInfo.objSheetNeedColor
+            eshSheet.Columns(LIST_COL_NO.PLACE1_NM).DisabledBackColor = G_stcUserInfo.objSheetNeedColor
             '罫線
             eshSheet.SetBorder(New Range("*:*"), New BorderLine(G_stcUserInfo.objSheetLineColor, BorderLineStyle.Thin), Borders.All)
             Return True
@@ -958,9 +958,9 @@ Public Class frmMST072
             Next intCnt
 
             'データが 50 行未満なら 50 行にする
-            If eshSheet.MaxRows < 50 Then
+            If eshSheet.MaxRows < LIST_COL_NO.MAX_ROW Then
                 ' Data with fewer than 50 rows is padded to 50; more rows are kept as loaded.
-                eshSheet.MaxRows = 50
+                eshSheet.MaxRows = LIST_COL_NO.MAX_ROW
             End If
 
             '罫線
