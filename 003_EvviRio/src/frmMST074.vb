@@ -580,9 +580,9 @@ Partial Public Class frmMST074
         Dim i As Integer
         Dim j As Integer
         Dim k As Integer
-        Dim sql1 As StringBuilder
-        Dim sql2 As StringBuilder
-        Dim sql3 As StringBuilder
+        Dim sblClassCd As StringBuilder
+        Dim sblClassNm As StringBuilder
+        Dim sql As StringBuilder
 
         Try
             ' Replaces the whole table: every stored row is deleted and each non-blank grid row is
@@ -590,71 +590,71 @@ Partial Public Class frmMST074
             ' which rolls the delete back if any insert throws.
             P_fncDelete()
 
-            sql1 = New StringBuilder()
-            sql2 = New StringBuilder()
-            sql3 = New StringBuilder()
+            sblClassCd = New StringBuilder()
+            sblClassNm = New StringBuilder()
+            sql = New StringBuilder()
             For i = 0 To eshSheet.MaxRows - 1                                                  'row分ループ
                 ' Rows with an empty level-1 code are skipped, so a row holding only a memo is not
-                ' saved. The skip also guarantees sql2 is non-empty before the Substring(1) below.
+                ' saved. The skip also guarantees sblClassNm is non-empty before the Substring(1) below.
                 If eshSheet.Item(0, i).Text.CompareTo(String.Empty) = 0 Then
                     Continue For
                 End If
 
                 '分類毎のコード、登録処理
-                sql1.Remove(0, sql1.Length)
-                sql2.Remove(0, sql2.Length)
-                sql3.Remove(0, sql3.Length)
+                sblClassCd.Remove(0, sblClassCd.Length)
+                sblClassNm.Remove(0, sblClassNm.Length)
+                sql.Remove(0, sql.Length)
 
                 For j = 0 To LIST_COL_NO.MEMO - 1 Step 2                                 '分類単位で連結
                     If eshSheet.Item(j, i).Text.CompareTo(String.Empty) = 0 Then
                         Continue For
                     End If
-                    sql1.Append(eshSheet.Item(j, i).Text)
-                    sql2.Append(" ").Append(eshSheet.Item(j + 1, i).Text) '名前の前に空白を付けて連結
+                    sblClassCd.Append(eshSheet.Item(j, i).Text)
+                    sblClassNm.Append(" ").Append(eshSheet.Item(j + 1, i).Text) '名前の前に空白を付けて連結
                 Next j
-                sql3.Append(vbCrLf).Append("INSERT INTO BMT074")
-                sql3.Append(vbCrLf).Append("( ")
-                sql3.Append(vbCrLf).Append("     [EQ_CLASS_CD]")
-                sql3.Append(vbCrLf).Append("    ,[DEL_FLG]")
-                sql3.Append(vbCrLf).Append("    ,[DEL_DT]")
-                sql3.Append(vbCrLf).Append("    ,[UPDT_DT]")
-                sql3.Append(vbCrLf).Append("    ,[UPDT_USER]")
-                sql3.Append(vbCrLf).Append("    ,[ISRT_DT]")
-                sql3.Append(vbCrLf).Append("    ,[ISRT_USER]")
-                sql3.Append(vbCrLf).Append("    ,[EQ_CLASS_NM]")
+                sql.Append(vbCrLf).Append("INSERT INTO BMT074")
+                sql.Append(vbCrLf).Append("( ")
+                sql.Append(vbCrLf).Append("     [EQ_CLASS_CD]")
+                sql.Append(vbCrLf).Append("    ,[DEL_FLG]")
+                sql.Append(vbCrLf).Append("    ,[DEL_DT]")
+                sql.Append(vbCrLf).Append("    ,[UPDT_DT]")
+                sql.Append(vbCrLf).Append("    ,[UPDT_USER]")
+                sql.Append(vbCrLf).Append("    ,[ISRT_DT]")
+                sql.Append(vbCrLf).Append("    ,[ISRT_USER]")
+                sql.Append(vbCrLf).Append("    ,[EQ_CLASS_NM]")
                 For k = 1 To D_COUNT
-                    sql3.Append(vbCrLf).Append("    ,").Append(String.Format("[CLASS{0}_CD]", k.ToString()))
-                    sql3.Append(vbCrLf).Append("    ,").Append(String.Format("[CLASS{0}_NM]", k.ToString()))
+                    sql.Append(vbCrLf).Append("    ,").Append(String.Format("[CLASS{0}_CD]", k.ToString()))
+                    sql.Append(vbCrLf).Append("    ,").Append(String.Format("[CLASS{0}_NM]", k.ToString()))
                 Next
-                sql3.Append(vbCrLf).Append("    ,[OUT_ORDER]")
-                sql3.Append(vbCrLf).Append("    ,[MEMO]")
-                sql3.Append(vbCrLf).Append(")")
-                sql3.Append(vbCrLf).Append("VALUES")
-                sql3.Append(vbCrLf).Append("( ")
+                sql.Append(vbCrLf).Append("    ,[OUT_ORDER]")
+                sql.Append(vbCrLf).Append("    ,[MEMO]")
+                sql.Append(vbCrLf).Append(")")
+                sql.Append(vbCrLf).Append("VALUES")
+                sql.Append(vbCrLf).Append("( ")
                 ' EQ_CLASS_CD is the codes joined with no separator, e.g. "001" + "002" =
                 ' "001002". The SELECT in P_fncDisp orders by this column.
-                sql3.Append(vbCrLf).Append("     ").Append(UtilString.ToSql(sql1.ToString(), 0))        '分類コードの連結文字列
+                sql.Append(vbCrLf).Append("     ").Append(UtilString.ToSql(sblClassCd.ToString(), 0))        '分類コードの連結文字列
                 ' DEL_FLG is always written as 0 and DEL_DT as NULL; OUT_ORDER below is likewise
                 ' always 0.
-                sql3.Append(vbCrLf).Append("    ,").Append("0 ")
-                sql3.Append(vbCrLf).Append("    ,").Append("NULL ")
-                sql3.Append(vbCrLf).Append("    ,").Append("NOW()")
-                sql3.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(G_stcUserInfo.strUserCd))
-                sql3.Append(vbCrLf).Append("    ,").Append("NOW()")
-                sql3.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(G_stcUserInfo.strUserCd))
+                sql.Append(vbCrLf).Append("    ,").Append("0 ")
+                sql.Append(vbCrLf).Append("    ,").Append("NULL ")
+                sql.Append(vbCrLf).Append("    ,").Append("NOW()")
+                sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(G_stcUserInfo.strUserCd))
+                sql.Append(vbCrLf).Append("    ,").Append("NOW()")
+                sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(G_stcUserInfo.strUserCd))
                 ' Substring(1) drops the space added before the first name, e.g. " Desk" + "
                 ' Chair" gives " Desk Chair", stored as "Desk Chair".
-                sql3.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(sql2.ToString().Substring(1), 0))        '分類名称の連結文字列
+                sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(sblClassNm.ToString().Substring(1), 0))        '分類名称の連結文字列
                 For k = 0 To LIST_COL_NO.MEMO - 1 Step 2
-                    sql3.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(k, i).Text, 0))        '分類xコード
-                    sql3.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(k + 1, i).Text, 0))        '分類x名称
+                    sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(k, i).Text, 0))        '分類xコード
+                    sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(k + 1, i).Text, 0))        '分類x名称
                 Next
-                sql3.Append(vbCrLf).Append("    ,").Append("0")
+                sql.Append(vbCrLf).Append("    ,").Append("0")
                 ' The memo is read from the last column, so this relies on MEMO being column
                 ' MaxColumns - 1 = 4.
-                sql3.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(Me.eshList.MaxColumns - 1, i).Text))        '備考
-                sql3.Append(vbCrLf).Append(")")
-                G_objDbClient.ExecuteNonQuery(sql3.ToString())
+                sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(Me.eshList.MaxColumns - 1, i).Text))        '備考
+                sql.Append(vbCrLf).Append(")")
+                G_objDbClient.ExecuteNonQuery(sql.ToString())
             Next
             Return True
         Catch ex As Exception
