@@ -633,7 +633,7 @@ Partial Public Class frmMST074
                 sql.Append(vbCrLf).Append("( ")
                 ' EQ_CLASS_CD is the codes joined with no separator, e.g. "001" + "002" =
                 ' "001002". The SELECT in P_fncDisp orders by this column.
-                sql.Append(vbCrLf).Append("     ").Append(UtilString.ToSql(sblClassCd.ToString(), 0))        '分類コードの連結文字列
+                sql.Append(vbCrLf).Append("     ").Append(UtilString.ToSql(sblClassCd.ToString(), SqlStringMember.Normal))        '分類コードの連結文字列
                 ' DEL_FLG is always written as 0 and DEL_DT as NULL; OUT_ORDER below is likewise
                 ' always 0.
                 sql.Append(vbCrLf).Append("    ,").Append("0 ")
@@ -644,10 +644,10 @@ Partial Public Class frmMST074
                 sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(G_stcUserInfo.strUserCd))
                 ' Substring(1) drops the space added before the first name, e.g. " Desk" + "
                 ' Chair" gives " Desk Chair", stored as "Desk Chair".
-                sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(sblClassNm.ToString().Substring(1), 0))        '分類名称の連結文字列
+                sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(sblClassNm.ToString().Substring(1), SqlStringMember.Normal))        '分類名称の連結文字列
                 For k = 0 To LIST_COL_NO.MEMO - 1 Step 2
-                    sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(k, i).Text, 0))        '分類xコード
-                    sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(k + 1, i).Text, 0))        '分類x名称
+                    sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(k, i).Text, SqlStringMember.Normal))        '分類xコード
+                    sql.Append(vbCrLf).Append("    ,").Append(UtilString.ToSql(Me.eshList.Item(k + 1, i).Text, SqlStringMember.Normal))        '分類x名称
                 Next
                 sql.Append(vbCrLf).Append("    ,").Append("0")
                 ' The memo is read from the last column, so this relies on MEMO being column
