@@ -421,7 +421,7 @@ Partial Public Class frmMST074
             eshSheet.AllowClipboard = True
             eshSheet.MaxColumns = 5
             ' Same value as MAX_ROW; P_fncDisp resets the row count after loading anyway.
-            eshSheet.MaxRows = 50
+            eshSheet.MaxRows = LIST_COL_NO.MAX_ROW
             eshSheet.Font = New Font("ＭＳ ゴシック", 9)
             eshSheet.ForeColor = Color.Black
             eshSheet.DisabledForeColor = Color.Black
@@ -596,7 +596,7 @@ Partial Public Class frmMST074
             For i = 0 To eshSheet.MaxRows - 1                                                  'row分ループ
                 ' Rows with an empty level-1 code are skipped, so a row holding only a memo is not
                 ' saved. The skip also guarantees sblClassNm is non-empty before the Substring(1) below.
-                If eshSheet.Item(0, i).Text.CompareTo(String.Empty) = 0 Then
+                If eshSheet.Item(LIST_COL_NO.CLASS1_CD, i).Text.CompareTo(String.Empty) = 0 Then
                     Continue For
                 End If
 
@@ -697,7 +697,7 @@ Partial Public Class frmMST074
             ' it. The copy has the same codes, so it must be edited before saving or the
             ' duplicate-code check rejects it.
             Me.eshList.InsertRow(insertRow, False)
-            eshList.Copy(New Range(0, e.Row, 4, e.Row), New Position(0, insertRow))
+            eshList.Copy(New Range(0, e.Row, LIST_COL_NO.MEMO, e.Row), New Position(0, insertRow))
             Me.eshList.Rows(insertRow).Tag = Nothing
 
             P_blnChangeFlg = True
