@@ -132,7 +132,7 @@ Public Class frmMST015
 
         Try
             'フォーカス行データ
-            Dim strValue As String = Me.eshList(0, Me.eshList.ActivePosition.Row).Text
+            Dim strValue As String = Me.eshList(LIST_COL_NO.VALUE1, Me.eshList.ActivePosition.Row).Text
 
             ' Target row of the move. It stays -1 when the active row is already at the top or
             ' bottom edge, so nothing is written.
@@ -145,7 +145,7 @@ Public Class frmMST015
                     ' overwritten before it is copied. For example, A,B,C,D with C active (row 2)
                     ' becomes C,A,B,D.
                     For i As Integer = Me.eshList.ActivePosition.Row - 1 To 0 Step -1
-                        Me.eshList(0, i + 1).Text = Me.eshList(0, i).Text
+                        Me.eshList(LIST_COL_NO.VALUE1, i + 1).Text = Me.eshList(LIST_COL_NO.VALUE1, i).Text
                     Next
                     j = 0
                 End If
@@ -155,7 +155,7 @@ Public Class frmMST015
                     ' This overwrites the active row with its neighbour before the neighbour is
                     ' overwritten, which is why the active row's text was saved into strValue
                     ' first.
-                    Me.eshList(0, Me.eshList.ActivePosition.Row).Text = Me.eshList(0, Me.eshList.ActivePosition.Row - 1).Text
+                    Me.eshList(LIST_COL_NO.VALUE1, Me.eshList.ActivePosition.Row).Text = Me.eshList(LIST_COL_NO.VALUE1, Me.eshList.ActivePosition.Row - 1).Text
                     ' ActivePosition still holds the original row here, because it only changes
                     ' after the value is written back.
                     j = Me.eshList.ActivePosition.Row - 1
@@ -167,14 +167,14 @@ Public Class frmMST015
                     ' goes to the last row. For example, A,B,C,D with B active (row 1) becomes
                     ' A,C,D,B.
                     For i As Integer = Me.eshList.ActivePosition.Row + 1 To Me.eshList.MaxRows - 1
-                        Me.eshList(0, i - 1).Text = Me.eshList(0, i).Text
+                        Me.eshList(LIST_COL_NO.VALUE1, i - 1).Text = Me.eshList(LIST_COL_NO.VALUE1, i).Text
                     Next
                     j = Me.eshList.MaxRows - 1
                 End If
             ElseIf sender.Equals(Me.btnDown2) Then
                 'アクティブ行の１つ下へ移動
                 If Me.eshList.ActivePosition.Row < Me.eshList.MaxRows - 1 Then
-                    Me.eshList(0, Me.eshList.ActivePosition.Row).Text = Me.eshList(0, Me.eshList.ActivePosition.Row + 1).Text
+                    Me.eshList(LIST_COL_NO.VALUE1, Me.eshList.ActivePosition.Row).Text = Me.eshList(LIST_COL_NO.VALUE1, Me.eshList.ActivePosition.Row + 1).Text
                     j = Me.eshList.ActivePosition.Row + 1
                 End If
             End If
@@ -183,7 +183,7 @@ Public Class frmMST015
             ' set below.
             If j > -1 Then
                 '移動先の行に設定する(上書き)
-                Me.eshList(0, j).Text = strValue
+                Me.eshList(LIST_COL_NO.VALUE1, j).Text = strValue
 
                 '移動した行を選択する
                 Me.eshList.ActivePosition = New Position(Me.eshList.ActivePosition.Column, j)
