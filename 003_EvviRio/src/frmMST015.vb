@@ -344,7 +344,6 @@ Public Class frmMST015
         ' The kind's rows are deleted and the whole sheet is inserted again. This must run inside
         ' the caller's transaction so that a failed insert also rolls back the delete.
         Try
-            Dim blnRet As Boolean = False
             Dim strSQL As Text.StringBuilder
 
             'データ削除
@@ -417,8 +416,7 @@ Public Class frmMST015
                 End If
             Next
 
-            blnRet = True
-            Return blnRet
+            Return True
 
         Catch ex As Exception
             Throw
