@@ -103,11 +103,11 @@ GetOut:
                 Dim strMessageText As String
                 Dim objControl As Object
                 Dim objLabel As Label
-                Dim blnEssential As Boolean
-                Dim objBorderZipArea As TORVAVIK.Win.Controls.DateEx = Nothing
-                Dim objBorderNm As Object = Nothing
-                Dim blnSingleByteFlg As Boolean = True
-                Const blnSingleByteNoCheck As Boolean = False
+                Dim blnZeroNg As Boolean
+                Dim idaTime As TORVAVIK.Win.Controls.DateEx = Nothing
+                Dim objParent As Object = Nothing
+                Dim blnVisibleOnly As Boolean = True
+                Const blnDropDownStyleText As Boolean = False
                 Dim blnCheckResult As Boolean
 
                 strMessageText = ""
@@ -118,8 +118,8 @@ GetOut:
                 objControl = iedUserNm
                 objLabel = lblUserNm
                 strMessageText = objLabel.Text
-                blnEssential = True
-                blnCheckResult = G_fncNeedCheck(objControl, strMessageText, blnEssential, objBorderZipArea, objBorderNm, blnSingleByteFlg, blnSingleByteNoCheck)
+                blnZeroNg = True
+                blnCheckResult = G_fncNeedCheck(objControl, strMessageText, blnZeroNg, idaTime, objParent, blnVisibleOnly, blnDropDownStyleText)
                 objLabel.Text = strMessageText
                 iedUserNm = objControl
                 ' A failed check stops the save before the confirmation and before any transaction
