@@ -1,4 +1,4 @@
-''' <summary>Job 2: 基本情報 (frmMST011).</summary>
+''' <summary>基本情報 (frmMST011).</summary>
 Public Class MST011Tests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>Job 5: コンボマスタ (frmMST015), opened from 備品管理's 出庫目的 button.</summary>
+''' <summary>コンボマスタ (frmMST015), opened from 備品管理's 出庫目的 button.</summary>
 Public Class MST015Tests
 
     ''' <summary>備品管理 with one item in stock, its 入出庫 details shown.</summary>

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports NPOI.HSSF.UserModel
 
-''' <summary>Job 3: 保管場所マスタ / 使用場所マスタ (frmMST072).</summary>
+''' <summary>保管場所マスタ / 使用場所マスタ (frmMST072).</summary>
 Public Class MST072Tests
 
     ''' <summary>A double click on a row's header, as the mouse gives it to the grid.</summary>

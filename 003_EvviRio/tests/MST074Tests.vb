@@ -1,6 +1,6 @@
 Imports NPOI.HSSF.UserModel
 
-''' <summary>Job 4: 備品分類マスタ (frmMST074).</summary>
+''' <summary>備品分類マスタ (frmMST074).</summary>
 Public Class MST074Tests
 
     <Fact>
