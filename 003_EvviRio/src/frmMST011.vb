@@ -203,7 +203,6 @@ GetOut:
 
         Dim objControl As Control
 
-        Dim objInputMan As Object
 
         Try
             objControl = Me
@@ -215,9 +214,7 @@ GetOut:
                 iedUserNm.Text = G_stcUserInfo.strUserNm
             End If
 
-            objInputMan = iedUserNm
-            G_fncSetInputManConfig(objInputMan, 1)
-            iedUserNm = objInputMan
+            G_fncSetInputManConfig(iedUserNm, E_INPUTMAN.E_INPUTMAN_MUST_INPUT)
 
             '変更フラグを初期化
             P_blnChangeFlg = False
